@@ -1,0 +1,4 @@
+Partial Class FormSetting
+    Inherits System.Windows.Forms.Form
+
+End Class
