@@ -1947,7 +1947,7 @@ Friend Class ClassFile
                 Dim bufferName As String
                 Dim larger As Long
                 If i = 0 Then
-                    bufferName = mOpt.BufferPath & "\Buffer0.buf"
+                    bufferName = mOpt.BufferPath & "\buffer0.buf"
                     ' With no existing buffer, the default size is SizeNand(0), or 1 MiB for the
                     ' .par file.
                     If IO.File.Exists(bufferName) Then larger = My.Computer.FileSystem.GetFileInfo(bufferName).Length Else larger = mDev.SizeNand(0)

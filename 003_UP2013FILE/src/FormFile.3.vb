@@ -301,8 +301,6 @@ Partial Public Class FormFile
             Case Else
                 CheckBoxNoneBuffer.Checked = False
         End Select
-        ' The select below decides the pages from this value, not from the value worked out above.
-        strOper = "OpenFile"
         Dim arrPage As New ArrayList
         Select Case strOper
             '-----打开文件
@@ -439,7 +437,7 @@ Partial Public Class FormFile
                 mResBack = clsFile.CalcCheckSum()
         End Select
     End Sub
-    Private Sub ButtonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOk.Click
         ' Picks the handler by the selected tab's name; if the handler returns False the dialog
         ' stays open so the user can correct the input.
         Select Case TabControl1.SelectedTab.Name
@@ -464,7 +462,7 @@ Partial Public Class FormFile
         mOk = True
         Hide()
     End Sub
-    Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         ' Cancel only clears mOk and leaves mOpt.FileName unchanged.
         mOk = False
         Hide()

@@ -42,7 +42,7 @@ Partial Public Class FormFile
         Next
     End Sub
 
-    Private Sub dgvOpen_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvOpen_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvOpen.CellContentClick
         Dim titles() As String
         Dim filterstr() As String
         Dim fn As String
@@ -118,14 +118,14 @@ Partial Public Class FormFile
         For i As Integer = 0 To mMaxArea
             ' Only areas with an existing BUFFER<n>.BUF get a target path. Other rows keep
             ' whatever path they already had.
-            If System.IO.File.Exists(mOpt.BufferPath & "\" & "BUFFER" & i.ToString & ".BUF") = True Then
+            If System.IO.File.Exists(mOpt.BufferPath & "\" & "buffer" & i.ToString & ".buf") = True Then
                 ns = dn & "\" & fname & "." & mAreaName(i)
                 dgvSave.Item(3, i).Value = ns
             End If
         Next
     End Sub
 
-    Private Sub dgvSave_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvSave_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvSave.CellContentClick
         Dim titles() As String
         Dim filterstr() As String
         Dim fn As String
@@ -150,12 +150,12 @@ Partial Public Class FormFile
     ''' Setting KeyChar to Chr(0) discards every typed key, so the device box cannot be edited from
     ''' the keyboard.
     ''' </summary>
-    Private Sub TextBoxOpenDevice_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TextBoxOpenDevice_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxOpenDevice.KeyPress
         e.KeyChar = Chr(0)
     End Sub
 
 
-    Private Sub ButtonSaveImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonSaveImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSaveImg.Click
         Dim fn As String
 
         SaveFileDialog1.Reset()
@@ -216,12 +216,12 @@ Partial Public Class FormFile
         Next
         mOpt.SelectArea = mSelectArea
         clsFile.Opt = mOpt
-        BackgroundWorker1.RunWorkerAsync(TextBoxSaveImgNote.Text)
+        BackgroundWorker1.RunWorkerAsync(TextBoxSaveProjNote.Text)
 
         Return True
     End Function
 
-    Private Sub ButtonOpenImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonOpenImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenImg.Click
         Dim fn As String
         Dim sel() As Boolean
         Dim dev As String
@@ -444,7 +444,7 @@ Partial Public Class FormFile
         End If
     End Sub
 
-    Private Sub ButtonOpenProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonOpenProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpenProject.Click
         Dim fn As String
         Dim sel() As Boolean
         Dim dev As String
@@ -498,7 +498,7 @@ Partial Public Class FormFile
         End If
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         Dim pn As String
 
         ' Leaves the checkbox as it is while a job runs.

@@ -1,0 +1,60 @@
+''' <summary>
+''' Does the main program's part for the plug-ins: each typed command (or the command given on the
+''' command line) shows a dialog or runs a job on the device and options of the host data, and
+''' prints every ReportApp line.
+''' </summary>
+Module Program
+    Private mDone As Boolean
+
+    <STAThread()>
+    Sub Main(ByVal args() As String)
+        If args.Length > 0 Then
+            Run(String.Join(" ", args))
+            Return
+        End If
+        Dim line As String = Console.ReadLine()
+        While line IsNot Nothing
+            Run(line)
+            line = Console.ReadLine()
+        End While
+    End Sub
+
+    Private Sub Run(ByVal cmd As String)
+        Dim w() As String = cmd.Trim().Split(" "c)
+        Select Case w(0)
+            Case "file"
+                ShowFile(If(w.Length > 1, w(1), "OpenFile"))
+            Case ""
+            Case Else
+                Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject")
+        End Select
+    End Sub
+
+    Private Sub Print(ByVal rep As String)
+        Console.WriteLine(rep)
+        Dim s() As String = Split(rep, "//")
+        If s(1) = "RefreshDeviceInfo" OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
+    End Sub
+
+    ''' <summary>Shows the file dialog for oper; after OK waits for its job and prints the checksums.</summary>
+    Private Sub ShowFile(ByVal oper As String)
+        Dim dll As New UP2013DLL.ClassDll
+        dll.GetDat()
+        Dim opt As gOptionStructure = dll.Opt
+        opt.OperType = oper
+        Dim frm As New UP2013FILE.FormFile
+        AddHandler frm.ReportApp, AddressOf Print
+        frm.Opt = opt
+        frm.Dev = dll.Dev
+        mDone = False
+        frm.ShowDialog()
+        While frm.Ok AndAlso Not mDone
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Console.WriteLine("Ok: " & frm.Ok)
+        For Each c As String In frm.Opt.ChecksumValue
+            If c <> "" Then Console.WriteLine("Checksum " & c)
+        Next
+    End Sub
+End Module
