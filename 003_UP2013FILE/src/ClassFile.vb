@@ -814,11 +814,6 @@ Friend Class ClassFile
                         clsImg.CheckSum = checkSum
                         clsImg.EncodePart(mPartType + area, 0)
                     Else
-                        If UCase(mDev.types) = "NAND" Then
-                            blocketSize = mDev.SizeNandBlock(0)
-                        Else
-                            blocketSize = 1024 * 1024
-                        End If
                         ' The tail beyond the file is filled with 0xFF and recorded as one type
                         ' 255 record up to buffersize - 1.
                         For addr = filesize To buffersize - 1 Step blocketSize
