@@ -19,4 +19,57 @@ Public Module ModuleCommon
         Return (Myst)            ' 返回数据
     End Function
 
+    ''' <summary>One byte as two uppercase hex digits: 10 gives "0A".</summary>
+    Public Function Hex00(ByVal b As Byte) As String
+        Return Right("0" & Hex(b), 2)
+    End Function
+
+    ''' <summary>
+    ''' The value of key in [section] of an ini file, or def when the file, section or key is
+    ''' missing. Section and key names match regardless of case, as on Windows.
+    ''' </summary>
+    Public Function GetINI(ByVal section As String, ByVal key As String, ByVal def As String, ByVal fn As String) As String
+        If Not File.Exists(fn) Then Return def
+        Dim inSection As Boolean = False
+        For Each line As String In File.ReadAllLines(fn)
+            Dim t As String = line.Trim()
+            If t.StartsWith("[") AndAlso t.EndsWith("]") Then
+                inSection = String.Equals(t.Substring(1, t.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase)
+            ElseIf inSection AndAlso t.Contains("=") AndAlso String.Equals(t.Substring(0, t.IndexOf("=")).Trim(), key, StringComparison.OrdinalIgnoreCase) Then
+                Return t.Substring(t.IndexOf("=") + 1).Trim()
+            End If
+        Next
+        Return def
+    End Function
+
+    ''' <summary>Sets key=value in [section] of an ini file, adding the section, key or file as needed.</summary>
+    Public Sub WriteINI(ByVal section As String, ByVal key As String, ByVal value As String, ByVal fn As String)
+        Dim lines As New List(Of String)
+        If File.Exists(fn) Then lines.AddRange(File.ReadAllLines(fn))
+        Dim sec As Integer = -1
+        Dim i As Integer
+        For i = 0 To lines.Count - 1
+            Dim t As String = lines(i).Trim()
+            If t.StartsWith("[") AndAlso t.EndsWith("]") Then
+                If sec >= 0 Then Exit For
+                If String.Equals(t.Substring(1, t.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase) Then sec = i
+            ElseIf sec >= 0 AndAlso t.Contains("=") AndAlso String.Equals(t.Substring(0, t.IndexOf("=")).Trim(), key, StringComparison.OrdinalIgnoreCase) Then
+                lines(i) = key & "=" & value
+                File.WriteAllLines(fn, lines)
+                Return
+            End If
+        Next
+        If sec < 0 Then
+            lines.Add("[" & section & "]")
+            i = lines.Count
+        End If
+        lines.Insert(i, key & "=" & value)
+        File.WriteAllLines(fn, lines)
+    End Sub
+
+    ''' <summary>For a KeyPress handler: digits and control keys pass, any other key becomes Chr(0).</summary>
+    Public Function GetKeyCharNumeral(ByVal c As Char) As Char
+        If Char.IsDigit(c) OrElse Char.IsControl(c) Then Return c
+        Return Chr(0)
+    End Function
 End Module

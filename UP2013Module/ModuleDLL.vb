@@ -55,6 +55,17 @@ Public Module ModuleDLL
         Currect = 255
     End Enum
 
+    ''' <summary>Socket masks: bit i is socket i+1.</summary>
+    Public Const cMdNone As Integer = 0, cMd1 As Integer = 1, cMd2 As Integer = 2, cMd3 As Integer = 4, cMd4 As Integer = 8
+
+    ''' <summary>Programmer ports for op and Ip.</summary>
+    Public Enum Cmd
+        OP_CS = 10
+        OP_WD = 13
+        OP_Md = &H23
+        IP_RD = 12
+    End Enum
+
     <Serializable()> Public Structure gDeviceStructure
         Public types, Manu, Device, Package, Adapter As String
         Public IdManuNor, IdDevNor, IdManuNand, IdDevNand As String

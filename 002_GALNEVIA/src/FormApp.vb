@@ -153,7 +153,7 @@ Partial Public Class FormApp
 
     Private WithEvents clsApp As New ClassApp
 
-    Private frmSetting As New FormSetting
+    Private WithEvents frmSetting As New FormSetting
     Private frmTouch As New UP2013TOUCH.FormTouch
 
     ''' <summary>
@@ -174,8 +174,8 @@ Partial Public Class FormApp
         ' then 2, so "2MB".
         s = s & "容量:" & mDev.SizeAll \ 1024 \ 1024 & "MB" & vbCrLf
         s = s & vbCrLf
-        s = s & "G0:" & File.GetLastWriteTime(gcBasePath & "\DAT\" & "G0.DAT") & vbCrLf
-        s = s & "L0:" & File.GetLastWriteTime(gcBasePath & "\DAT\" & "L0.DAT") & vbCrLf
+        s = s & "G0:" & File.GetLastWriteTime(Path.Combine(gcBasePath, "DAT", "G0.DAT")) & vbCrLf
+        s = s & "L0:" & File.GetLastWriteTime(Path.Combine(gcBasePath, "DAT", "L0.DAT")) & vbCrLf
         txtDevice.Text = s
         '选项
         CheckBoxTouch.Checked = mOpt.CheckTouch
@@ -209,7 +209,7 @@ Partial Public Class FormApp
         clsApp.Opt = mOpt
         clsApp.GetDat(True)
         DisplayDevice()
-        FileSystemWatcher1.Path = gcBasePath & "\DAT"
+        FileSystemWatcher1.Path = Path.Combine(gcBasePath, "DAT")
 
         clsDll.Dev = mDev
         clsDll.Opt = mOpt
@@ -244,6 +244,11 @@ Partial Public Class FormApp
         mUsbDeviceList = New USBDeviceList(1)
         InitForApp()
         mBusy = False
+    End Sub
+
+    ''' <summary>The settings dialog's requests (Pick, Self-check, FinishSetApp) run as ClassFlash jobs.</summary>
+    Private Sub SettingReport(ByVal rep As String) Handles frmSetting.ReportApp
+        clsApp.FlashDoWork(Split(rep, "//")(1))
     End Sub
 
     Private Sub tsbNormalCheckFlashId_Click(sender As System.Object, e As System.EventArgs) Handles tsbNormalCheckFlashId.Click

@@ -34,7 +34,7 @@ Public Class FormSetting
             ' This is the only place mAppIniFileName is set, so Opt must be assigned before the
             ' form is shown. Left throws if BufferPath has fewer than 4 characters. Example:
             ' "D:\Data\Buf1" keeps "D:\Data\" and gives "D:\Data\\INI\MCU_SSC1650.ini".
-            mAppIniFileName = Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650.ini"
+            mAppIniFileName = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650.ini"
         End Set
     End Property
 
@@ -157,7 +157,7 @@ Public Class FormSetting
     ''' </summary>
     Private Sub SaveAppInfo()
         Dim AppInfoFileName As String
-        AppInfoFileName = Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "app.info"
+        AppInfoFileName = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "app.info"
         WriteINI("FinishSetApp", "TipType", mTipType, AppInfoFileName)
         WriteINI("FinishSetApp", "FormCloseType", mFormCloseType, AppInfoFileName)
         WriteINI("FinishSetApp", "ShowType", mShowType, AppInfoFileName)
@@ -796,8 +796,8 @@ Public Class FormSetting
         If (mAppIni.Eui64ValueGetMode = 0) Then
             Return True
         End If
-        Dim EuiFileName As String = Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
-        Dim Programmer As String = "01"
+        Dim EuiFileName As String = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
+        Dim Programmer As String = "Programmer01"
         Dim EuiKeyName() As String = {"UsbConnect", "PGMADR", "EUIC", "ECNT", "PVER"}
         Dim CurrentProgrammer As Integer
 
@@ -820,7 +820,7 @@ Public Class FormSetting
     ''' </summary>
     Private msEui64Value3BStartValue As String = "000001"
     Private Function ReadEui64() As Boolean
-        Dim EuiFileName As String = Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
+        Dim EuiFileName As String = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
         If Not (File.Exists(EuiFileName)) Then
             Return False
         End If
@@ -847,7 +847,7 @@ Public Class FormSetting
     End Function
 
     Private Function InitEui64Ini() As Boolean
-        Dim EuiFileName As String = Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
+        Dim EuiFileName As String = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
         Dim IniExists As Boolean = File.Exists(EuiFileName)
         Dim Programmer As String = "01"
         Dim EuiKeyName() As String = {"UsbConnect", "PGMADR", "EUIC", "ECNT", "PVER"}
