@@ -1,0 +1,56 @@
+Imports System.Windows.Forms
+Imports GALNEVIA
+
+''' <summary>The settings dialog as FormApp shows it, with the ini that the next job follows.</summary>
+Public Class FormSettingTests
+    Private ReadOnly mIni As String = gcBasePath & "\INI\MCU_SSC1650.ini"
+
+    Private Function Dialog(ByVal app As ClassApp) As FormSetting
+        Dim frm As New FormSetting
+        frm.Dev = app.Dev
+        frm.Opt = app.Opt
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    Private Function NewApp() As ClassApp
+        Dim app As New ClassApp
+        app.GetDev(True)
+        app.GetOpt(True)
+        app.Opt = app.Opt
+        Return app
+    End Function
+
+    <Fact>
+    Public Sub OkSavesTheIniThatTheNextJobReads()
+        Sta(Sub()
+                IO.File.Delete(mIni)
+                Dim app = NewApp()
+                Dim frm = Dialog(app)
+                frm.CheckBoxCheckId.Checked = False
+                frm.ButtonOk.PerformClick()
+                Assert.True(frm.Ok)
+                Dim ini As ModuleApp.AppIniStructure
+                Assert.True(ReadAppIni(ini, app.Dev, app.Opt, mIni))
+                Assert.False(ini.CheckId)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DefaultRestoresAndSavesAndCancelKeepsIt()
+        Sta(Sub()
+                Dim app = NewApp()
+                Dim ini As ModuleApp.AppIniStructure
+                DefaultAppIni(ini, app.Dev, app.Opt)
+                ini.CheckId = False
+                SaveAppIni(ini, mIni)
+                Dim frm = Dialog(app)
+                frm.ButtonDefault.PerformClick()
+                frm.ButtonCancel.PerformClick()
+                Assert.False(frm.Ok)
+                Assert.True(ReadAppIni(ini, app.Dev, app.Opt, mIni))
+                Assert.True(ini.CheckId)
+            End Sub)
+    End Sub
+End Class
