@@ -398,7 +398,7 @@ Partial Class FormApp
         'FileSystemWatcher1
         '
         Me.FileSystemWatcher1.EnableRaisingEvents = True
-        Me.FileSystemWatcher1.Filter = "*.dat"
+        Me.FileSystemWatcher1.Filter = "*.DAT"
         Me.FileSystemWatcher1.NotifyFilter = System.IO.NotifyFilters.LastWrite
         Me.FileSystemWatcher1.SynchronizingObject = Me
         '

@@ -341,10 +341,14 @@ Partial Public Class FormApp
 
     Private Sub FileSystemWatcher1_Changed(sender As Object, e As System.IO.FileSystemEventArgs) Handles FileSystemWatcher1.Changed
         ' This runs on the UI thread because SynchronizingObject is the form, so the 100 ms
-        ' sleep blocks the window. Any *.dat write in the folder triggers a reload, and one
+        ' sleep blocks the window. Any *.DAT write in the folder triggers a reload, and one
         ' save can raise several events.
         System.Threading.Thread.Sleep(100)
         clsApp.GetDat(True)
+        clsApp.GetDev(True)
+        mDev = clsApp.Dev
+        clsApp.GetOpt(True)
+        mOpt = clsApp.Opt
         DisplayDevice()
         Pro("自动更新了L0.DAT,G0.DAT", Color.Black)
     End Sub
