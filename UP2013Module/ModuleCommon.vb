@@ -72,4 +72,53 @@ Public Module ModuleCommon
         If Char.IsDigit(c) OrElse Char.IsControl(c) Then Return c
         Return Chr(0)
     End Function
+
+    ''' <summary>For a KeyPress handler: hex digits and control keys pass, any other key becomes Chr(0).</summary>
+    Public Function GetKeyCharHex(ByVal c As Char) As Char
+        If Uri.IsHexDigit(c) OrElse Char.IsControl(c) Then Return c
+        Return Chr(0)
+    End Function
+
+    ''' <summary>Hex text to bytes, two digits a byte: "15FF" gives {&amp;H15, &amp;HFF}.</summary>
+    Public Function StringToBytes(ByVal s As String) As Byte()
+        Dim b(s.Length \ 2 - 1) As Byte
+        For i As Integer = 0 To b.Length - 1
+            b(i) = Convert.ToByte(s.Substring(i * 2, 2), 16)
+        Next
+        Return b
+    End Function
+
+    ''' <summary>
+    ''' The bits of n bytes from s read as one big-endian number, one element per bit, least
+    ''' significant bit first: element i is bit i of the number.
+    ''' </summary>
+    Public Function BytesToBits_BigEndian(ByVal d() As Byte, ByVal s As Integer, ByVal n As Integer) As Byte()
+        Dim bits(n * 8 - 1) As Byte
+        For i As Integer = 0 To n * 8 - 1
+            bits(i) = CByte((d(s + n - 1 - i \ 8) >> (i Mod 8)) And 1)
+        Next
+        Return bits
+    End Function
+
+    ''' <summary>l elements of a bit array from s as "0"/"1" characters joined with sep.</summary>
+    Public Function HexAllBits(ByVal bits() As Byte, ByVal s As Integer, ByVal l As Integer, ByVal sep As String) As String
+        Dim t As New Text.StringBuilder
+        For i As Integer = s To s + l - 1
+            If i > s Then t.Append(sep)
+            t.Append(bits(i).ToString)
+        Next
+        Return t.ToString
+    End Function
+
+    ''' <summary>
+    ''' n bits of a "0"/"1" string from 1-based position p (least significant bit first) packed into
+    ''' n/8 bytes, lowest byte first: bits p to p+7 make byte 0.
+    ''' </summary>
+    Public Function BitsToBytes(ByVal bits As String, ByVal p As Integer, ByVal n As Integer) As Byte()
+        Dim b((n + 7) \ 8 - 1) As Byte
+        For i As Integer = 0 To n - 1
+            If Mid(bits, p + i, 1) = "1" Then b(i \ 8) = CByte(b(i \ 8) Or (1 << (i Mod 8)))
+        Next
+        Return b
+    End Function
 End Module

@@ -58,6 +58,19 @@ Public Module ModuleDLL
     ''' <summary>Socket masks: bit i is socket i+1.</summary>
     Public Const cMdNone As Integer = 0, cMd1 As Integer = 1, cMd2 As Integer = 2, cMd3 As Integer = 4, cMd4 As Integer = 8
 
+    ''' <summary>The eMMC areas, also the index of their buffer file.</summary>
+    Public Enum EMMCAREA
+        USER = 0
+        EXTCSD
+        BOOT1
+        BOOT2
+        RPMB
+        GPP1
+        GPP2
+        GPP3
+        GPP4
+    End Enum
+
     ''' <summary>Programmer ports for op and Ip.</summary>
     Public Enum Cmd
         OP_CS = 10

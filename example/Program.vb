@@ -24,16 +24,19 @@ Module Program
         Select Case w(0)
             Case "file"
                 ShowFile(If(w.Length > 1, w(1), "OpenFile"))
+            Case "CheckId", "AutoProgram", "ReadFlash", "BlankFlash", "EraseFlash", "ProgramFlash", "VerifyFlash"
+                RunJob(NewApp(), w(0))
             Case ""
             Case Else
-                Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject")
+                Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject, " &
+                                  "CheckId, AutoProgram, ReadFlash, BlankFlash, EraseFlash, ProgramFlash, VerifyFlash")
         End Select
     End Sub
 
     Private Sub Print(ByVal rep As String)
         Console.WriteLine(rep)
         Dim s() As String = Split(rep, "//")
-        If s(1) = "RefreshDeviceInfo" OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
+        If s(1) = "RefreshDeviceInfo" OrElse s(1) = "StopProgram" OrElse s(1) = "ShowAppSetting" OrElse s(2).StartsWith("2++2++2++2") OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
     End Sub
 
     ''' <summary>Shows the file dialog for oper; after OK waits for its job and prints the checksums.</summary>
@@ -56,5 +59,25 @@ Module Program
         For Each c As String In frm.Opt.ChecksumValue
             If c <> "" Then Console.WriteLine("Checksum " & c)
         Next
+    End Sub
+
+    ''' <summary>001's ClassApp as the main program sets it up: device, options and its ini.</summary>
+    Private Function NewApp() As GALNEVIA.ClassApp
+        Dim app As New GALNEVIA.ClassApp
+        AddHandler app.ReportApp, AddressOf Print
+        app.GetDev(True)
+        app.GetOpt(True)
+        app.GetAppIni(True)
+        app.Opt = app.Opt
+        Return app
+    End Function
+
+    ''' <summary>Runs one job of 001 and prints its reports until it ends.</summary>
+    Private Sub RunJob(ByVal app As GALNEVIA.ClassApp, ByVal oper As String)
+        mDone = False
+        app.FlashDoWork(oper)
+        While Not mDone
+            Threading.Thread.Sleep(20)
+        End While
     End Sub
 End Module

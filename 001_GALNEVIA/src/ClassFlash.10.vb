@@ -92,7 +92,7 @@ Partial Friend Class ClassFlash
 
         ' Opens BUFFER<area>.BUF, for example BUFFER0.BUF, under BufferPath. The file offset is
         ' passed as the start address, so file byte N is written to device address N.
-        fsBuffer = New FileStream(mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fsBuffer = New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Res = eMmcWrite(fsBuffer, sAddr, sAddr, eAddr, LenErase, kB, area)
         If Res <> UP2013Module.ModuleDLL.gRes.gResSuccess Then
             fsBuffer.Close()
@@ -181,7 +181,7 @@ Partial Friend Class ClassFlash
         Next
 
         '打开原始文件的BufferFile和ParFile
-        fsBuf = New FileStream(mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fsBuf = New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         fsPar = New FileStream(mArea.ParFileName, FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
 
         '判断是否需要读取原始文件
@@ -772,7 +772,7 @@ L_EndOfBifProgImage:
             Return False
         End If
 
-        fsRead = New FileStream(mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fsRead = New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
 
         Dim pAddr As Long
         For pAddr = sAddr To eAddr Step LenErase
@@ -863,7 +863,7 @@ L_EndOfBifProgImage:
             End If
         Next
 
-        fsBuffer = New FileStream(mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fsBuffer = New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Res = eMmcFastVerify(fsBuffer, sAddr, sAddr, eAddr, LenErase, kB, area)
 
         If Res <> UP2013Module.ModuleDLL.gRes.gResSuccess Then

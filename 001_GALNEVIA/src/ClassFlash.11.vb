@@ -7,7 +7,6 @@ Partial Friend Class ClassFlash
 
     '*********************************************
     'eMMC Operations
-    Private Property clsDll As ClassDll
     ' Area disk
 
 #Region "EMMC 鍑芥暟"
@@ -79,7 +78,7 @@ Partial Friend Class ClassFlash
         Next
         ' Files are opened only after the area select, so the cancel returns above leave nothing
         ' open. FileShare.Read lets other readers open the same files.
-        fsBuffer = New System.IO.FileStream(mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fsBuffer = New System.IO.FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         fsImage = New System.IO.FileStream(mArea.ParFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
         isSuccess = True
         ' Fill pattern for parts that are not normal data. With ERASED_MEM_CONT = 0 every byte is
@@ -476,7 +475,7 @@ Partial Friend Class ClassFlash
 
             ' The expected EXT_CSD image is the start of the area 1 buffer file, matching the
             ' fixed area = 1.
-            fsBuffer = New System.IO.FileStream(mOpt.BufferPath & "\BUFFER" & "1" & ".BUF", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+            fsBuffer = New System.IO.FileStream(mOpt.BufferPath & "\buffer" & "1" & ".buf", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
             ReDim dataBuf(511)
             fsBuffer.Seek(0, IO.SeekOrigin.Begin)
             fsBuffer.Read(dataBuf, 0, dataBuf.Length)

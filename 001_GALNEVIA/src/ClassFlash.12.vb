@@ -8,7 +8,6 @@ Imports System.Math
 
 Partial Friend Class ClassFlash
 
-    Private Property clsDll As UP2013DLL.ClassDll
 
     Public Delegate Sub ReportFlashEventHandler(ByVal rep As String)
 
@@ -207,7 +206,7 @@ Partial Friend Class ClassFlash
 
         '-----------------------------------
         Dim bufferFs As New System.IO.FileStream(mOpt.BufferPath & "\" & _
-                                                 "BUFFER" & area.ToString & ".BUF", _
+                                                 "buffer" & area.ToString & ".buf", _
                                                  System.IO.FileMode.Open, _
                                                  System.IO.FileAccess.Read, _
                                                  System.IO.FileShare.Read)

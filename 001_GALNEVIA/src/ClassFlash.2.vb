@@ -3,11 +3,6 @@ Imports UP2013Module.ModuleDLL
 
 Partial Class ClassFlash
 #Region "全局常量定义"
-    ''' <summary>
-    ''' Socket mask with one bit per socket (bit i = socket #i+1), so all four sockets give &amp;HF.
-    ''' The Md, MdNc, Rmd, MdBjt and MdNoTouch masks use the same bit layout.
-    ''' </summary>
-    Private Const cMdVal As Integer = &HF
 
 #End Region
 

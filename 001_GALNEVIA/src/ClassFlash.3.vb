@@ -909,7 +909,7 @@ Partial Friend Class ClassFlash
         End If
 
         ' FileMode.Open throws if the file does not exist, and this method has no handler for it.
-        fsBuf0 = New FileStream(Me.mOpt.BufferPath & "\BUFFER1.BUF", FileMode.Open, FileAccess.Read, FileShare.Read)
+        fsBuf0 = New FileStream(Me.mOpt.BufferPath & "\buffer1.buf", FileMode.Open, FileAccess.Read, FileShare.Read)
 
         ReDim sBuf0(511)
 

@@ -40,7 +40,7 @@ Partial Class ClassFlash
         ReDim Buffer(3)
 
         'Read buffer file
-        fs = New System.IO.FileStream(mOpt.BufferPath & "\BUFFER1.BUF", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fs = New System.IO.FileStream(mOpt.BufferPath & "\buffer1.buf", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         fs.Seek(0, IO.SeekOrigin.Begin)
         fs.Read(BufferECS, 0, BufferECS.Length)
         fs.Close()
@@ -478,7 +478,7 @@ Partial Class ClassFlash
 
 
         'Read buffer file
-        fs = New System.IO.FileStream(mOpt.BufferPath & "\BUFFER1.BUF", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+        fs = New System.IO.FileStream(mOpt.BufferPath & "\buffer1.buf", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         fs.Seek(0, IO.SeekOrigin.Begin)
         fs.Read(Buffer, 0, Buffer.Length)
         fs.Close()

@@ -37,7 +37,7 @@ Partial Friend Class ClassFlash
             End If
         End If
 
-        FileName = mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF"
+        FileName = mOpt.BufferPath & "\buffer" & area.ToString & ".buf"
         ' The .BUF file has to exist even when the .ini does not, since its length is read
         ' unconditionally.
         FileLen = FileIO.FileSystem.GetFileInfo(FileName).Length

@@ -298,7 +298,7 @@ Partial Friend Class ClassFlash
             srcImage = 0
             srcImageName = ""
             Dim parImage As String
-            parImage = mOpt.BufferPath & "\" & "BUFFER.PAR"
+            parImage = mOpt.BufferPath & "\" & "buffer.par"
 
             If mOpt.NoneBuffer Then
 
@@ -430,11 +430,11 @@ Partial Friend Class ClassFlash
                 If mOpt.MassMode Then
                     ReportRunning(Lang("清空缓冲区 ", "Clear buffer ") & mAreaName(i) & " " & Ok.ToString & ".")
                 End If
-                FPathName = BufferPath & "\BUFFER" & i.ToString & ".INI"
+                FPathName = BufferPath & "\BUFFER" & i.ToString & ".ini"
                 If System.IO.File.Exists(FPathName) Then
                     System.IO.File.Delete(FPathName)
                 End If
-                FPathName = BufferPath & "\BUFFER.PAR"
+                FPathName = BufferPath & "\buffer.par"
                 If System.IO.File.Exists(FPathName) Then
                     System.IO.File.Delete(FPathName)
                 End If
@@ -541,7 +541,7 @@ Partial Friend Class ClassFlash
 
             ' OpenOrCreate does not truncate, so only the first 512 bytes are replaced and the
             ' rest of the file keeps its length and content.
-            fsImg = New System.IO.FileStream(mOpt.BufferPath & "\Buffer" & i.ToString & ".buf", IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.Write)
+            fsImg = New System.IO.FileStream(mOpt.BufferPath & "\buffer" & i.ToString & ".buf", IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.Write)
             fsImg.Seek(0, IO.SeekOrigin.Begin)
             fsImg.Write(ExtCsdData, 0, ExtCsdData.Length)
             fsImg.Close()
@@ -637,7 +637,7 @@ Partial Friend Class ClassFlash
             End If
 
 
-            fsImg = New System.IO.FileStream(mOpt.BufferPath & "\Buffer" & i.ToString & ".buf", IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.Write)
+            fsImg = New System.IO.FileStream(mOpt.BufferPath & "\buffer" & i.ToString & ".buf", IO.FileMode.OpenOrCreate, IO.FileAccess.Write, IO.FileShare.Write)
             fsImg.Seek(0, IO.SeekOrigin.Begin)
             fsImg.Write(ExtCsdData, 0, ExtCsdData.Length)
             fsImg.Close()

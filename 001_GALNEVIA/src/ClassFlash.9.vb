@@ -45,7 +45,7 @@ Partial Friend Class ClassFlash
         ' number, so buf(A) is the value for register A. If the file is shorter, the unread
         ' bytes stay 0.
         Dim buf(511) As Byte
-        Dim fsBuf1 As New FileStream(mOpt.BufferPath & "\BUFFER1.BUF", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim fsBuf1 As New FileStream(mOpt.BufferPath & "\buffer1.buf", FileMode.Open, FileAccess.Read, FileShare.Read)
         fsBuf1.Seek(0, SeekOrigin.Begin)
         fsBuf1.Read(buf, 0, buf.Length)
         fsBuf1.Close()
@@ -124,7 +124,7 @@ Partial Friend Class ClassFlash
         res = clsDll.SetTimeout(mOpt.PulseNand, mOpt.TimeOutNand, time)
         If isCancel(res) Then Return False
         Dim buf(511) As Byte
-        Dim fsBuf1 As New FileStream(mOpt.BufferPath & "\BUFFER1.BUF", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim fsBuf1 As New FileStream(mOpt.BufferPath & "\buffer1.buf", FileMode.Open, FileAccess.Read, FileShare.Read)
         fsBuf1.Seek(0, SeekOrigin.Begin)
         fsBuf1.Read(buf, 0, buf.Length)
         fsBuf1.Close()
@@ -309,7 +309,7 @@ Partial Friend Class ClassFlash
         Dim red As Long
         ' OpenOrCreate does not truncate, so if the buffer file was longer before, its bytes
         ' past the newly written range remain.
-        Dim fs As New FileStream(mOpt.BufferPath & "\Buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+        Dim fs As New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
         Try
             Dim pageSize As Integer = mDev.SizeNandPage(0)
             Dim pageCount As Integer = 1
@@ -392,7 +392,7 @@ Partial Friend Class ClassFlash
         res = clsDll.emmcSelectArea((mExtCSD(0, 179) And &B1111000) Or u, Me.Md)
         If isCancel(res) Then Return False
         Dim red As Long
-        Dim fs As New FileStream(mOpt.BufferPath & "\Buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+        Dim fs As New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
         Try
             Dim pageSize As Integer = mDev.SizeNandPage(0)
             Dim pageCount As Integer = 1

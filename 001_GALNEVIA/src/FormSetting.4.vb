@@ -257,7 +257,7 @@ Partial Public Class FormSetting
                 collSizeBuf.Add(((UserButterEndAddress + 1) \ 1048576).ToString)
             End If
         End If
-        Dim ImageSize As Long = FileIO.FileSystem.GetFileInfo(mOpt.BufferPath & "\BUFFER0.BUF").Length
+        Dim ImageSize As Long = FileIO.FileSystem.GetFileInfo(mOpt.BufferPath & "\buffer0.buf").Length
         ' Files under 1 MiB are skipped because their size would show as 0 MiB. For example, a
         ' 5242880 byte file adds "4FFFFF" and "5".
         If ImageSize >= 1048576 Then

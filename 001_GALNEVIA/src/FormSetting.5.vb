@@ -120,7 +120,7 @@ Partial Public Class FormSetting
         Dim fname As String
         Try
             ReDim bb(511)
-            fname = mOpt.BufferPath & "\BUFFER1.BUF"
+            fname = mOpt.BufferPath & "\buffer1.buf"
             If My.Computer.FileSystem.FileExists(fname) Then
                 bb = My.Computer.FileSystem.ReadAllBytes(fname)
                 ' With no file, the caller receives 512 zero bytes. extcsd must hold at least 512
@@ -138,7 +138,7 @@ Partial Public Class FormSetting
     Private Function SetBufferExtCsd(ByVal extcsd As Byte()) As Boolean
         Dim bb(511) As Byte
         Dim fname As String
-        fname = mOpt.BufferPath & "\BUFFER1.BUF"
+        fname = mOpt.BufferPath & "\buffer1.buf"
         If My.Computer.FileSystem.FileExists(fname) Then
             bb = My.Computer.FileSystem.ReadAllBytes(fname)
             ' A file of another length is padded with zeros or cut to 512 bytes before the
@@ -461,7 +461,7 @@ Partial Public Class FormSetting
         ' This is only a warning, so the box stays checked. It is skipped when NoneBuffer is set.
         ' BUFFER2 holds BOOT 1, BUFFER3 holds BOOT 2 and BUFFER4 holds RPMB, while BUFFER1 is the
         ' register buffer.
-        If mOpt.NoneBuffer = False And CheckBoxBoot1.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER2.BUF") = False Then
+        If mOpt.NoneBuffer = False And CheckBoxBoot1.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer2.buf") = False Then
             MsgBox(Lang("检测到没有打开 BOOT 1 文件到缓冲区！ " & vbCrLf & _
                         "如果需要写入数据到芯片, 请先打开 BOOT 1 文件并设置相关属性;  " & vbCrLf & _
                         "如果芯片已有 BOOT 1, 可以读取数据到缓冲区。", "No open the BOOT 1 file to buffer! " & vbCrLf & _
@@ -472,7 +472,7 @@ Partial Public Class FormSetting
 
     Private Sub CheckBoxBoot2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxBoot2.CheckedChanged
         If mBusy Then Exit Sub
-        If mOpt.NoneBuffer = False And CheckBoxBoot2.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER3.BUF") = False Then
+        If mOpt.NoneBuffer = False And CheckBoxBoot2.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer3.buf") = False Then
             MsgBox(Lang("检测到没有打开 BOOT 2 文件到缓冲区！ " & vbCrLf & _
                         "如果需要写入数据到芯片, 请先打开 BOOT 2 文件并设置相关属性;  " & vbCrLf & _
                         "如果芯片已有 BOOT 2, 可以读取数据到缓冲区。", "No open the BOOT 2 file to buffer! " & vbCrLf & _
@@ -483,7 +483,7 @@ Partial Public Class FormSetting
 
     Private Sub CheckBoxRPMB_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBoxRPMB.CheckedChanged
         If mBusy Then Exit Sub
-        If mOpt.NoneBuffer = False And CheckBoxRPMB.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER4.BUF") = False Then
+        If mOpt.NoneBuffer = False And CheckBoxRPMB.Checked = True And My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer4.buf") = False Then
             MsgBox(Lang("检测到没有打开 RPMB 文件到缓冲区！ " & vbCrLf & _
                         "如果需要写入数据到芯片, 请先打开 RPMB 文件并设置相关属性;  " & vbCrLf & _
                         "如果芯片已有 RPMB, 可以读取数据到缓冲区。", "No open the RPMB file to buffer! " & vbCrLf & _

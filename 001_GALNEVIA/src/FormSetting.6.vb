@@ -13,7 +13,7 @@ Partial Public Class FormSetting
         ' checked, buffers are in use, and BUFFER5.BUF is missing. GPP1 to GPP4 use BUFFER5 to
         ' BUFFER8.
         If mBusy Then
-        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp1.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER5.BUF")) Then
+        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp1.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer5.buf")) Then
             MsgBox(Lang("检测到没有打开 GPP1 文件到缓冲区！ " & vbCrLf &
                         "如果需要写入数据到芯片, 请先打开 GPP1 文件并设置相关属性; " & _
                         " " & vbCrLf & "如果芯片已有 GPP1, 可以读取数据到缓冲区。",
@@ -26,7 +26,7 @@ Partial Public Class FormSetting
 
     Private Sub CheckBoxGpp2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxGpp2.CheckedChanged
         If mBusy Then
-        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp2.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER6.BUF")) Then
+        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp2.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer6.buf")) Then
             MsgBox(Lang("检测到没有打开 GPP2 文件到缓冲区！ " & vbCrLf &
                         "如果需要写入数据到芯片, 请先打开 GPP2 文件并设置相关属性; " & _
                         " " & vbCrLf & "如果芯片已有 GPP2, 可以读取数据到缓冲区。",
@@ -39,7 +39,7 @@ Partial Public Class FormSetting
 
     Private Sub CheckBoxGpp3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxGpp3.CheckedChanged
         If mBusy Then
-        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp3.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER7.BUF")) Then
+        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp3.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer7.buf")) Then
             MsgBox(Lang("检测到没有打开 GPP3 文件到缓冲区！ " & vbCrLf &
                         "如果需要写入数据到芯片, 请先打开 GPP3 文件并设置相关属性; " & _
                         " " & vbCrLf & "如果芯片已有 GPP3, 可以读取数据到缓冲区。",
@@ -52,7 +52,7 @@ Partial Public Class FormSetting
 
     Private Sub CheckBoxGpp4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxGpp4.CheckedChanged
         If mBusy Then
-        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp4.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\BUFFER8.BUF")) Then
+        ElseIf (mOpt.NoneBuffer = False And CheckBoxGpp4.Checked = True And Not My.Computer.FileSystem.FileExists(mOpt.BufferPath & "\buffer8.buf")) Then
             MsgBox(Lang("检测到没有打开 GPP4 文件到缓冲区！ " & vbCrLf &
                         "如果需要写入数据到芯片, 请先打开 GPP4 文件并设置相关属性; " & _
                         " " & vbCrLf & "如果芯片已有 GPP4, 可以读取数据到缓冲区。",
@@ -496,7 +496,7 @@ Partial Public Class FormSetting
                 End If
             End If
 
-            fileName1 = mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF"
+            fileName1 = mOpt.BufferPath & "\buffer" & area.ToString & ".buf"
             If File.Exists(fileName1) Then
                 bufferSize = FileIO.FileSystem.GetFileInfo(fileName1).Length
                 ' Addresses are clamped to the .BUF file length. A start past the end resets to 0.
@@ -526,7 +526,7 @@ Partial Public Class FormSetting
         Dim fileName As String
         Dim bufferSize As Long
 
-        fileName = mOpt.BufferPath & "\BUFFER" & area.ToString & ".BUF"
+        fileName = mOpt.BufferPath & "\buffer" & area.ToString & ".buf"
         If File.Exists(fileName) Then
             bufferSize = FileIO.FileSystem.GetFileInfo(fileName).Length
             If bufferSize > 0 Then

@@ -8,6 +8,9 @@
 ' answers the EUI-64 commands: E1 (pick) returns the last 64 bytes of the information block,
 ' C3 (self-check) returns 78 56 34 12 once the main array is programmed and the protect byte
 ' A5 is at 7C2h. The chip sits in its socket on the device's adapter; no key is ever pressed.
+' Each of the four sockets also holds an eMMC: CID from the device's IdManuNand/IdDevNand, an
+' EXT_CSD built from the device's sizes, and the areas USER, BOOT1, BOOT2, RPMB and GPP1-4 kept
+' in 4 KiB chunks, so unwritten space costs nothing and reads as erased (00h).
 Imports System.Runtime.Serialization
 
 Public Class ClassDll
@@ -266,5 +269,210 @@ Public Class ClassDll
             If mHirom(addr + i) <> &HFF Then Return gRes.FAIL
         Next
         Return gRes.OK
+    End Function
+
+    Private Const cChunk As Integer = 4096
+    Private Shared ReadOnly mExt(3)() As Byte
+    Private Shared ReadOnly mAreaOf(3) As Integer
+    Private Shared ReadOnly mData As New Dictionary(Of String, Byte())
+    Private mSelMd As Integer = &HF
+
+    ''' <summary>The sockets in mask md, as indices 0 to 3.</summary>
+    Private Shared Iterator Function Sockets(ByVal md As Integer) As IEnumerable(Of Integer)
+        For i As Integer = 0 To 3
+            If (md And (1 << i)) <> 0 Then Yield i
+        Next
+    End Function
+
+    ''' <summary>Socket s's EXT_CSD, built from the device the first time.</summary>
+    Private Function Ext(ByVal s As Integer) As Byte()
+        SyncLock mData
+            If mExt(s) Is Nothing Then
+                Dim e(511) As Byte
+                Dim sectors As Long = Dev.SizeNand(0) \ 512
+                e(192) = 8
+                e(160) = 7
+                e(224) = 1
+                e(221) = 1
+                e(226) = 1
+                e(168) = 1
+                e(157) = CByte(Math.Min(255, Dev.SizeNand(0) \ (512 * 1024)))
+                For i As Integer = 0 To 3
+                    e(212 + i) = CByte((sectors >> (8 * i)) And &HFF)
+                Next
+                mExt(s) = e
+            End If
+            Return mExt(s)
+        End SyncLock
+    End Function
+
+    Private Function Erased(ByVal s As Integer) As Byte
+        Return If(Ext(s)(181) = 1, CByte(&HFF), CByte(0))
+    End Function
+
+    Private Function Chunk(ByVal s As Integer, ByVal addr As Long, ByVal create As Boolean) As Byte()
+        Dim key As String = s & "/" & mAreaOf(s) & "/" & (addr \ cChunk)
+        Dim c As Byte() = Nothing
+        If Not mData.TryGetValue(key, c) AndAlso create Then
+            c = New Byte(cChunk - 1) {}
+            If Erased(s) <> 0 Then c = Filled(cChunk)
+            mData(key) = c
+        End If
+        Return c
+    End Function
+
+    Private Function ReadArea(ByVal s As Integer, ByVal addr As Long, ByVal len As Integer) As Byte()
+        Dim d(len - 1) As Byte
+        SyncLock mData
+            For i As Integer = 0 To len - 1
+                Dim c = Chunk(s, addr + i, False)
+                d(i) = If(c Is Nothing, Erased(s), c((addr + i) Mod cChunk))
+            Next
+        End SyncLock
+        Return d
+    End Function
+
+    Private Sub WriteArea(ByVal s As Integer, ByVal addr As Long, ByVal d() As Byte, ByVal len As Integer)
+        SyncLock mData
+            For i As Integer = 0 To len - 1
+                Chunk(s, addr + i, True)((addr + i) Mod cChunk) = d(i)
+            Next
+        End SyncLock
+    End Sub
+
+    Private Shared Function FromStream(ByVal fs As IO.FileStream, ByVal off As Long, ByVal len As Integer) As Byte()
+        Dim d(len - 1) As Byte
+        fs.Seek(off, IO.SeekOrigin.Begin)
+        fs.Read(d, 0, len)
+        Return d
+    End Function
+
+    ''' <summary>Selects the sockets that the eMMC register calls act on.</summary>
+    Public Function emmcSetMd(ByVal md As Integer) As gRes
+        mSelMd = md
+        Return If(Cancel, gRes.Cancel, gRes.PASS)
+    End Function
+
+    Public Function emmcReadId(ByRef idm As String, ByRef idh As String, ByRef sn As String) As gRes
+        idm = Dev.IdManuNand
+        idh = Dev.IdDevNand
+        sn = Hex(mSelMd).PadLeft(8, "0"c)
+        Return If(Cancel, gRes.Cancel, gRes.PASS)
+    End Function
+
+    Public Function emmcReadExtCsd(ByVal buf() As Byte) As gRes
+        If Cancel Then Return gRes.Cancel
+        Array.Copy(Ext(Sockets(mSelMd).First()), buf, 512)
+        Return gRes.PASS
+    End Function
+
+    Public Function emmcWriteExtCsd(ByVal index As Integer, ByVal value As Byte) As gRes
+        If Cancel Then Return gRes.Cancel
+        For Each s In Sockets(mSelMd)
+            Ext(s)(index) = value
+        Next
+        Return gRes.PASS
+    End Function
+
+    Public Function emmcSetBootAndRpmbSize(ByVal boot As Integer, ByVal rpmb As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        For Each s In Sockets(mSelMd)
+            Ext(s)(226) = CByte(boot)
+            Ext(s)(168) = CByte(rpmb)
+        Next
+        Return gRes.PASS
+    End Function
+
+    ''' <summary>
+    ''' Writes PARTITION_CONFIG (EXT_CSD 179) of the sockets in md, all four when none is given;
+    ''' its access bits pick the area: 0 USER, 1 BOOT1, 2 BOOT2, 3 RPMB, 4 to 7 GPP1 to GPP4.
+    ''' </summary>
+    Public Function emmcSelectArea(ByVal v As Integer, Optional ByVal md As Integer = &HF) As gRes
+        If Cancel Then Return gRes.Cancel
+        For Each s In Sockets(md)
+            Ext(s)(179) = CByte(v And &HFF)
+            mAreaOf(s) = If((v And 7) = 0, 0, (v And 7) + 1)
+        Next
+        Return gRes.PASS
+    End Function
+
+    ''' <summary>Reads into fs; kind is 0 when the block is all 00h, else 1.</summary>
+    Public Function ReadEmmc(ByVal fs As IO.FileStream, ByVal bufOff As Long, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer, ByRef kind As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        Dim d = ReadArea(Sockets(md).First(), addr, len)
+        fs.Seek(bufOff, IO.SeekOrigin.Begin)
+        fs.Write(d, 0, len)
+        kind = If(d.All(Function(b) b = 0), 0, 1)
+        Return gRes.PASS
+    End Function
+
+    Public Function ReadNand(ByVal buf() As Byte, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        Array.Copy(ReadArea(Sockets(md).First(), addr, len), buf, len)
+        Return gRes.PASS
+    End Function
+
+    Public Function VerifyNand(ByVal fs As IO.FileStream, ByVal bufOff As Long, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        Return If(FromStream(fs, bufOff, len).SequenceEqual(ReadArea(Sockets(md).First(), addr, len)), gRes.PASS, gRes.FAIL)
+    End Function
+
+    ''' <summary>Erases pages startPage up to (not including) endPage of the selected area.</summary>
+    Public Function eMmcErase(ByVal startPage As Long, ByVal endPage As Long, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        Dim last As Long = endPage * 512
+        For Each s In Sockets(md)
+            For a As Long = startPage * 512 To last - 1 Step cChunk
+                Dim n As Integer = CInt(Math.Min(cChunk - a Mod cChunk, last - a))
+                Dim e(n - 1) As Byte
+                If Erased(s) <> 0 Then e = Filled(n)
+                WriteArea(s, a, e, n)
+            Next
+        Next
+        rmd = md
+        Return gRes.PASS
+    End Function
+
+    Public Function eMmcWrite(ByVal buf() As Byte, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        For Each s In Sockets(md)
+            WriteArea(s, addr, buf, len)
+        Next
+        rmd = md
+        Return gRes.gResSuccess
+    End Function
+
+    Public Function eMmcWrite(ByVal fs As IO.FileStream, ByVal bufOff As Long, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcWrite(FromStream(fs, bufOff, len), addr, len, page, md, rmd)
+    End Function
+
+    ''' <summary>rmd keeps the sockets whose data equals buf; PASS when all of md do.</summary>
+    Public Function eMmcFastVerify(ByVal buf() As Byte, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        If Cancel Then Return gRes.Cancel
+        rmd = 0
+        For Each s In Sockets(md)
+            If ReadArea(s, addr, len).SequenceEqual(buf.Take(len)) Then rmd = rmd Or (1 << s)
+        Next
+        Return If(rmd = md, gRes.PASS, gRes.FAIL)
+    End Function
+
+    Public Function eMmcFastVerify(ByVal fs As IO.FileStream, ByVal bufOff As Long, ByVal addr As Long, ByVal len As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcFastVerify(FromStream(fs, bufOff, len), addr, len, page, md, rmd)
+    End Function
+
+    Public Function eMmcWriteBlock(ByVal buf() As Byte, ByVal blk As Integer, ByVal n As Integer, ByVal bsz As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcWrite(buf, CLng(blk) * bsz, n * bsz, page, md, rmd)
+    End Function
+
+    Public Function eMmcWriteBlock(ByVal fs As IO.FileStream, ByVal bufBlk As Integer, ByVal blk As Integer, ByVal n As Integer, ByVal bsz As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcWrite(fs, CLng(bufBlk) * bsz, CLng(blk) * bsz, n * bsz, page, md, rmd)
+    End Function
+
+    Public Function eMmcFastVerifyBlock(ByVal buf() As Byte, ByVal blk As Integer, ByVal n As Integer, ByVal bsz As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcFastVerify(buf, CLng(blk) * bsz, n * bsz, page, md, rmd)
+    End Function
+
+    Public Function eMmcFastVerifyBlock(ByVal fs As IO.FileStream, ByVal bufBlk As Integer, ByVal blk As Integer, ByVal n As Integer, ByVal bsz As Integer, ByVal page As Integer, ByVal md As Integer, ByRef rmd As Integer) As gRes
+        Return eMmcFastVerify(fs, CLng(bufBlk) * bsz, CLng(blk) * bsz, n * bsz, page, md, rmd)
     End Function
 End Class
