@@ -41,10 +41,14 @@ Public Class ClassDll
         Return True
     End Function
 
-    ''' <summary>The main program keeps its buffers in gcBasePath\BUF unless the options name a folder.</summary>
+    ''' <summary>
+    ''' The main program keeps its buffers in gcBasePath\BUF, a folder its installation makes,
+    ''' unless the options name another.
+    ''' </summary>
     Public Function GetOpt() As Boolean
         Dim o As gOptionStructure = ReadDat(Of gOptionStructure)("L0.DAT")
         If String.IsNullOrEmpty(o.BufferPath) Then o.BufferPath = gcBasePath & "\BUF"
+        IO.Directory.CreateDirectory(o.BufferPath)
         Opt = o
         Return True
     End Function
@@ -324,19 +328,29 @@ Public Class ClassDll
     Private Function ReadArea(ByVal s As Integer, ByVal addr As Long, ByVal len As Integer) As Byte()
         Dim d(len - 1) As Byte
         SyncLock mData
-            For i As Integer = 0 To len - 1
+            Dim i As Integer = 0
+            While i < len
+                Dim n As Integer = CInt(Math.Min(cChunk - (addr + i) Mod cChunk, len - i))
                 Dim c = Chunk(s, addr + i, False)
-                d(i) = If(c Is Nothing, Erased(s), c((addr + i) Mod cChunk))
-            Next
+                If c Is Nothing Then
+                    If Erased(s) <> 0 Then Array.Copy(Filled(n), 0, d, i, n)
+                Else
+                    Array.Copy(c, CInt((addr + i) Mod cChunk), d, i, n)
+                End If
+                i += n
+            End While
         End SyncLock
         Return d
     End Function
 
     Private Sub WriteArea(ByVal s As Integer, ByVal addr As Long, ByVal d() As Byte, ByVal len As Integer)
         SyncLock mData
-            For i As Integer = 0 To len - 1
-                Chunk(s, addr + i, True)((addr + i) Mod cChunk) = d(i)
-            Next
+            Dim i As Integer = 0
+            While i < len
+                Dim n As Integer = CInt(Math.Min(cChunk - (addr + i) Mod cChunk, len - i))
+                Array.Copy(d, i, Chunk(s, addr + i, True), CInt((addr + i) Mod cChunk), n)
+                i += n
+            End While
         End SyncLock
     End Sub
 

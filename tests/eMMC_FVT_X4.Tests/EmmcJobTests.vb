@@ -1,0 +1,152 @@
+Imports System.Windows.Forms
+Imports GALNEVIA
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' 001's jobs as the main program runs them: files opened into the buffers with 003's dialog,
+''' then each job through ClassApp on the four simulated eMMC sockets.
+''' </summary>
+Public Class EmmcJobTests
+    Private ReadOnly mReps As New List(Of String)
+    Private ReadOnly mBuf As String = gcBasePath & "\BUF"
+    Private ReadOnly mIni As String = gcBasePath & "\INI\eMMC_FVT_X4.ini"
+    Private ReadOnly mUser() As Byte = MakeUser()
+
+    Private Shared Function MakeUser() As Byte()
+        Dim b = RandomBytes(600 * 1024, 11)
+        Array.Clear(b, 100 * 1024, 300 * 1024)
+        Return b
+    End Function
+
+    Private Sub Collect(ByVal r As String)
+        SyncLock mReps
+            mReps.Add(r)
+        End SyncLock
+    End Sub
+
+    Private Function Reps() As String()
+        SyncLock mReps
+            Return mReps.ToArray()
+        End SyncLock
+    End Function
+
+    ''' <summary>Opens fw.USER and fw.EXT_CSD into the buffers with FormFile, as a user does.</summary>
+    Private Sub OpenFiles()
+        Dim dir = TempDir()
+        Dim files = {IO.Path.Combine(dir, "fw.USER"), IO.Path.Combine(dir, "fw.EXT_CSD")}
+        IO.File.WriteAllBytes(files(0), mUser)
+        IO.File.WriteAllBytes(files(1), New Byte(511) {})
+        Sta(Sub()
+                Dim dll As New UP2013DLL.ClassDll
+                dll.GetDat()
+                Dim opt = dll.Opt
+                opt.OperType = "OpenFile"
+                Dim frm As New UP2013FILE.FormFile
+                AddHandler frm.ReportApp, AddressOf Collect
+                frm.Opt = opt
+                frm.Dev = dll.Dev
+                frm.Show()
+                Application.DoEvents()
+                frm.dgvOpen.Item(3, 0).Value = files(0)
+                frm.dgvOpen.Item(3, 1).Value = files(1)
+                mReps.Clear()
+                frm.ButtonOk.PerformClick()
+                Assert.True(WaitFor(Function() Reps().Any(Function(r) r.Contains("RefreshDeviceInfo"))))
+            End Sub)
+    End Sub
+
+    Private Function NewApp(Optional ByVal ini As Func(Of ModuleApp.AppIniStructure, ModuleApp.AppIniStructure) = Nothing) As ClassApp
+        Dim app As New ClassApp
+        AddHandler app.ReportApp, AddressOf Collect
+        app.GetDev(True)
+        app.GetOpt(True)
+        IO.File.Delete(mIni)
+        app.GetAppIni(True)
+        If ini IsNot Nothing Then
+            Dim a As ModuleApp.AppIniStructure
+            ReadAppIni(a, app.Dev, app.Opt, mIni)
+            SaveAppIni(ini(a), mIni)
+            app.GetAppIni(True)
+        End If
+        app.Opt = app.Opt
+        Return app
+    End Function
+
+    ''' <summary>Runs the job to its end and returns its last report.</summary>
+    Private Function Run(ByVal app As ClassApp, ByVal oper As String, Optional ByVal during As Action = Nothing) As String
+        SyncLock mReps
+            mReps.Clear()
+        End SyncLock
+        app.FlashDoWork(oper)
+        If during IsNot Nothing Then during()
+        Dim ended = Function(r As String) Split(r, "//")(1) = "StopProgram" OrElse Split(r, "//")(2).StartsWith("2++2++2++2")
+        Assert.True(WaitFor(Function() Reps().Any(ended), 120), String.Join(vbLf, Reps()))
+        Return Reps().First(ended)
+    End Function
+
+    Private Shared Function Passed(ByVal rep As String) As Boolean
+        Dim res = Split(Split(rep, "//")(2), "++")
+        Return res(0) = "1" AndAlso res(4) = "1"
+    End Function
+
+    <Fact>
+    Public Sub CheckIdFindsTheChipInEverySocket()
+        Dim rep = Run(NewApp(), "CheckId")
+        Assert.True(Passed(rep), rep)
+        Assert.Contains("#4=OK", rep)
+    End Sub
+
+    <Fact>
+    Public Sub OpenedFilesAreProgrammedVerifiedAndReadBack()
+        OpenFiles()
+        Dim app = NewApp()
+        Assert.True(Passed(Run(app, "EraseFlash")))
+        Assert.True(Passed(Run(app, "ProgramFlash")), String.Join(vbLf, Reps()))
+        Assert.True(Passed(Run(app, "VerifyFlash")), String.Join(vbLf, Reps()))
+        IO.File.Delete(mBuf & "\buffer0.buf")
+        Assert.True(Passed(Run(app, "ReadFlash")), String.Join(vbLf, Reps()))
+        Assert.Equal(mUser, IO.File.ReadAllBytes(mBuf & "\buffer0.buf").Take(mUser.Length).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub EraseThenBlankPasses()
+        OpenFiles()
+        Dim app = NewApp()
+        Run(app, "ProgramFlash")
+        Assert.True(Passed(Run(app, "EraseFlash")))
+        Assert.True(Passed(Run(app, "BlankFlash")), String.Join(vbLf, Reps()))
+    End Sub
+
+    <Fact>
+    Public Sub AutoProgramRunsEveryStepOfItsIni()
+        OpenFiles()
+        Dim rep = Run(NewApp(), "AutoProgram")
+        Assert.True(Passed(rep), String.Join(vbLf, Reps()))
+        Dim all = String.Join(vbLf, Reps())
+        Assert.Contains("Erasing", all)
+        Assert.Contains("EXT_CSD", all)
+    End Sub
+
+    <Fact>
+    Public Sub VerifyFindsAChangedByte()
+        OpenFiles()
+        Dim app = NewApp()
+        Run(app, "EraseFlash")
+        Run(app, "ProgramFlash")
+        Dim b = IO.File.ReadAllBytes(mBuf & "\buffer0.buf")
+        b(5) = CByte(b(5) Xor 1)
+        IO.File.WriteAllBytes(mBuf & "\buffer0.buf", b)
+        Assert.False(Passed(Run(app, "VerifyFlash")))
+    End Sub
+
+    <Fact>
+    Public Sub AnotherChipIdStopsTheJob()
+        Dim rep = Run(NewApp(Function(a)
+                                 a.IdDevNand = "OTHER1"
+                                 a.CanIdError = False
+                                 Return a
+                             End Function), "CheckId")
+        Assert.False(Passed(rep), rep)
+    End Sub
+End Class
