@@ -36,7 +36,7 @@ Module Program
     Private Sub Print(ByVal rep As String)
         Console.WriteLine(rep)
         Dim s() As String = Split(rep, "//")
-        If s(1) = "RefreshDeviceInfo" OrElse s(1) = "StopProgram" OrElse s(1) = "ShowAppSetting" OrElse s(2).StartsWith("2++2++2++2") OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
+        If s(1) = "RefreshDeviceInfo" OrElse s(1) = "StopProgram" OrElse s(1) = "ShowAppSetting" OrElse s(2).StartsWith("2++") OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
     End Sub
 
     ''' <summary>Shows the file dialog for oper; after OK waits for its job and prints the checksums.</summary>

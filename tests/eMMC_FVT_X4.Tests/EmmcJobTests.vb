@@ -36,7 +36,9 @@ Public Class EmmcJobTests
         Dim dir = TempDir()
         Dim files = {IO.Path.Combine(dir, "fw.USER"), IO.Path.Combine(dir, "fw.EXT_CSD")}
         IO.File.WriteAllBytes(files(0), mUser)
-        IO.File.WriteAllBytes(files(1), New Byte(511) {})
+        Dim extcsd(511) As Byte
+        extcsd(192) = 8
+        IO.File.WriteAllBytes(files(1), extcsd)
         Sta(Sub()
                 Dim dll As New UP2013DLL.ClassDll
                 dll.GetDat()
@@ -55,6 +57,28 @@ Public Class EmmcJobTests
                 Assert.True(WaitFor(Function() Reps().Any(Function(r) r.Contains("RefreshDeviceInfo"))))
             End Sub)
     End Sub
+
+    ''' <summary>Saves the buffers as an image with FormFile's Save Image tab.</summary>
+    Private Function SaveImage() As String
+        Dim img = IO.Path.Combine(TempDir(), "fw.img")
+        Sta(Sub()
+                Dim dll As New UP2013DLL.ClassDll
+                dll.GetDat()
+                Dim opt = dll.Opt
+                opt.OperType = "SaveImage"
+                Dim frm As New UP2013FILE.FormFile
+                AddHandler frm.ReportApp, AddressOf Collect
+                frm.Opt = opt
+                frm.Dev = dll.Dev
+                frm.Show()
+                Application.DoEvents()
+                frm.TextBoxSaveImg.Text = img
+                mReps.Clear()
+                frm.ButtonOk.PerformClick()
+                Assert.True(WaitFor(Function() Reps().Any(Function(r) r.Contains("RefreshDeviceInfo"))))
+            End Sub)
+        Return img
+    End Function
 
     Private Function NewApp(Optional ByVal ini As Func(Of ModuleApp.AppIniStructure, ModuleApp.AppIniStructure) = Nothing) As ClassApp
         Dim app As New ClassApp
@@ -80,7 +104,7 @@ Public Class EmmcJobTests
         End SyncLock
         app.FlashDoWork(oper)
         If during IsNot Nothing Then during()
-        Dim ended = Function(r As String) Split(r, "//")(1) = "StopProgram" OrElse Split(r, "//")(2).StartsWith("2++2++2++2")
+        Dim ended = Function(r As String) Split(r, "//")(1) = "StopProgram" OrElse Split(r, "//")(2).StartsWith("2++")
         Assert.True(WaitFor(Function() Reps().Any(ended), 120), String.Join(vbLf, Reps()))
         Return Reps().First(ended)
     End Function
@@ -107,6 +131,7 @@ Public Class EmmcJobTests
         IO.File.Delete(mBuf & "\buffer0.buf")
         Assert.True(Passed(Run(app, "ReadFlash")), String.Join(vbLf, Reps()))
         Assert.Equal(mUser, IO.File.ReadAllBytes(mBuf & "\buffer0.buf").Take(mUser.Length).ToArray())
+        Assert.True(New IO.FileInfo(SaveImage()).Length > mUser.Length \ 2)
     End Sub
 
     <Fact>
@@ -148,5 +173,55 @@ Public Class EmmcJobTests
                                  Return a
                              End Function), "CheckId")
         Assert.False(Passed(rep), rep)
+    End Sub
+
+    <Fact>
+    Public Sub CancelDuringAJobStopsIt()
+        Dim app = NewApp()
+        Dim cancelled As Boolean = False
+        AddHandler app.ReportApp, Sub(r)
+                                      If Not cancelled AndAlso Split(r, "//")(1) = "ReadFlash" AndAlso Split(r, "//")(6) <> "0" Then
+                                          cancelled = True
+                                          app.Cancel = True
+                                      End If
+                                  End Sub
+        Dim rep = Run(app, "ReadFlash")
+        Assert.True(cancelled)
+        Assert.StartsWith("2++", Split(rep, "//")(2))
+        Assert.DoesNotContain(Reps(), Function(r) r.Contains("Read device completed"))
+    End Sub
+
+    <Fact>
+    Public Sub CorruptIniFallsBackToTheDefaults()
+        Sta(Sub()
+                Dim app = NewApp()
+                IO.File.WriteAllText(mIni, "not an ini")
+                Answered.Clear()
+                Dim tm = AnswerBoxes()
+                Assert.False(app.GetAppIni(True))
+                tm.Stop()
+                Assert.NotEmpty(Answered)
+                Dim a As ModuleApp.AppIniStructure
+                Assert.True(ReadAppIni(a, app.Dev, app.Opt, mIni))
+                Assert.True(a.CheckId)
+            End Sub)
+        Assert.True(Passed(Run(NewApp(), "CheckId")))
+    End Sub
+
+    <Fact>
+    Public Sub AnImageIsProgrammedWithoutTheBuffers()
+        OpenFiles()
+        Dim img = SaveImage()
+        Dim app = NewApp()
+        Run(app, "EraseFlash")
+        Dim o = app.Opt
+        o.NoneBuffer = True
+        o.ImageName = img
+        app.Opt = o
+        IO.File.Delete(mBuf & "\buffer0.buf")
+        Assert.True(Passed(Run(app, "ProgramFlash")), String.Join(vbLf, Reps()))
+        Assert.True(Passed(Run(app, "VerifyFlash")), String.Join(vbLf, Reps()))
+        Run(NewApp(), "ReadFlash")
+        Assert.Equal(mUser, IO.File.ReadAllBytes(mBuf & "\buffer0.buf").Take(mUser.Length).ToArray())
     End Sub
 End Class
