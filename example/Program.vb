@@ -24,12 +24,14 @@ Module Program
         Select Case w(0)
             Case "file"
                 ShowFile(If(w.Length > 1, w(1), "OpenFile"))
+            Case "setting"
+                ShowSetting()
             Case "CheckId", "AutoProgram", "ReadFlash", "BlankFlash", "EraseFlash", "ProgramFlash", "VerifyFlash"
                 RunJob(NewApp(), w(0))
             Case ""
             Case Else
                 Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject, " &
-                                  "CheckId, AutoProgram, ReadFlash, BlankFlash, EraseFlash, ProgramFlash, VerifyFlash")
+                                  "CheckId, AutoProgram, ReadFlash, BlankFlash, EraseFlash, ProgramFlash, VerifyFlash, setting")
         End Select
     End Sub
 
@@ -79,5 +81,43 @@ Module Program
         While Not mDone
             Threading.Thread.Sleep(20)
         End While
+    End Sub
+
+    Private mRequest As String
+    Private mShowAgain As Boolean
+
+    ''' <summary>Prints the dialog's reports and keeps the job it asks for.</summary>
+    Private Sub SettingReport(ByVal rep As String)
+        Console.WriteLine(rep)
+        Dim oper As String = Split(rep, "//")(1)
+        If oper = "ReadExtcsdBySetting" OrElse oper = "CompareExtcsdBySetting" OrElse oper = "SetBootRpmbSizeBySetting" Then mRequest = oper
+    End Sub
+
+    ''' <summary>
+    ''' Shows 001's settings dialog as the main program does; a job the dialog asks for runs through
+    ''' ClassApp, and when it reports ShowAppSetting the same dialog is shown again.
+    ''' </summary>
+    Private Sub ShowSetting()
+        Dim app As GALNEVIA.ClassApp = NewApp()
+        AddHandler app.ReportApp, Sub(r) If Split(r, "//")(1) = "ShowAppSetting" Then mShowAgain = True
+        Dim frm As New GALNEVIA.FormSetting
+        AddHandler frm.ReportApp, AddressOf SettingReport
+        frm.AppId = 0
+        frm.Opt = app.Opt
+        frm.Dev = app.Dev
+        frm.ShowType = "Setting"
+        Do
+            mRequest = ""
+            mShowAgain = False
+            frm.ShowDialog()
+            If mRequest = "" Then Exit Do
+            app.GetAppIni(True)
+            RunJob(app, mRequest)
+            Dim t As Date = Now.AddSeconds(1)
+            While Not mShowAgain AndAlso Now < t
+                Threading.Thread.Sleep(20)
+            End While
+        Loop While mShowAgain
+        Console.WriteLine("Ok: " & frm.Ok)
     End Sub
 End Module

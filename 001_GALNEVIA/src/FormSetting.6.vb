@@ -160,7 +160,7 @@ Partial Public Class FormSetting
         Dim info1() As String
         ' The flag is cleared first, so one button press leads to one comparison.
         mCompareExtcsdBySetting = False
-        bufExtcsdPath = mOpt.BufferPath & "\bufExtcsdFER1.bufExtcsd"
+        bufExtcsdPath = mOpt.BufferPath & "\buffer1.buf"
         If My.Computer.FileSystem.FileExists(bufExtcsdPath) Then
             bufExtcsd = My.Computer.FileSystem.ReadAllBytes(bufExtcsdPath)
             ' A shorter file is padded with zeros and a longer one is cut to 512 bytes, so indexes
@@ -222,7 +222,7 @@ Partial Public Class FormSetting
         Dim info1() As String
         mParseExtcsdBySetting = False
 
-        bufExtcsdPath = mOpt.BufferPath & "\bufExtcsdFER1.bufExtcsd"
+        bufExtcsdPath = mOpt.BufferPath & "\buffer1.buf"
 
         info = ""
         ' The left value comes from ExtcsdComp and is labelled chip; the right comes from Extcsd
