@@ -7,7 +7,9 @@
 ' an erase) for later reads, verifies and blank checks in this process. The chip's firmware
 ' answers the EUI-64 commands: E1 (pick) returns the last 64 bytes of the information block,
 ' C3 (self-check) returns 78 56 34 12 once the main array is programmed and the protect byte
-' A5 is at 7C2h. The chip sits in its socket on the device's adapter; no key is ever pressed.
+' A5 is at 7C2h. The adapter on the programmer and the NOR chip in it are those of the first
+' device the host selects; a later device with another adapter or ID does not fit them. A chip
+' is in the socket (Touched) unless a test takes it out; no key is ever pressed.
 ' Each of the four sockets also holds an eMMC: CID from the device's IdManuNand/IdDevNand, an
 ' EXT_CSD built from the device's sizes, and the areas USER, BOOT1, BOOT2, RPMB and GPP1-4 kept
 ' in 4 KiB chunks, so unwritten space costs nothing and reads as erased (00h).
@@ -18,6 +20,10 @@ Public Class ClassDll
     Public Property Opt As gOptionStructure
     Public Property Cancel As Boolean
     Public Event ReportDll(ByVal r As String)
+
+    ''' <summary>Whether the chip touches the socket's pins; a test may take it out.</summary>
+    Public Shared Property Touched As Boolean = True
+    Private Shared mAdapter, mIdManu, mIdDev As String
 
     Private Shared ReadOnly mMain As Byte() = Filled(&H10000)
     Private Shared ReadOnly mHirom As Byte() = Filled(&H800)
@@ -130,16 +136,17 @@ Public Class ClassDll
         Return If(Cancel, gRes.Cancel, gRes.OK)
     End Function
 
-    ''' <summary>The adapter on the programmer is the device's ("name#B"); ERROR when the device names none.</summary>
+    ''' <summary>The adapter on the programmer ("name#B"); ERROR when there is none.</summary>
     Public Function CheckForTouch(ByVal m As Integer, Optional ByVal adInfo() As String = Nothing, Optional ByVal adVol() As Integer = Nothing) As gRes
-        If String.IsNullOrEmpty(Dev.Adapter) Then Return gRes.ERROR
-        If adInfo IsNot Nothing Then adInfo(0) = Dev.Adapter & "#B"
+        If mAdapter Is Nothing Then mAdapter = Dev.Adapter
+        If String.IsNullOrEmpty(mAdapter) Then Return gRes.ERROR
+        If adInfo IsNot Nothing Then adInfo(0) = mAdapter & "#B"
         If adVol IsNot Nothing Then adVol(0) = 3300
         Return gRes.OK
     End Function
 
     Public Function CheckTouch() As gRes
-        Return gRes.OK
+        Return If(Touched, gRes.OK, gRes.FAIL)
     End Function
 
     Public Function CheckUnTouch() As gRes
@@ -148,7 +155,8 @@ Public Class ClassDll
 
     ''' <summary>Every pin the device uses is in contact.</summary>
     Public Function ReadTouch(ByVal pins() As Byte) As gRes
-        If Dev.PinTouch IsNot Nothing Then Array.Copy(Dev.PinTouch, pins, Math.Min(pins.Length, Dev.PinTouch.Length))
+        Array.Clear(pins, 0, pins.Length)
+        If Touched AndAlso Dev.PinTouch IsNot Nothing Then Array.Copy(Dev.PinTouch, pins, Math.Min(pins.Length, Dev.PinTouch.Length))
         Return gRes.OK
     End Function
 
@@ -175,8 +183,12 @@ Public Class ClassDll
     End Function
 
     Public Function ReadIdNor(ByRef manu As String, ByRef dev As String) As gRes
-        manu = Me.Dev.IdManuNor
-        dev = Me.Dev.IdDevNor
+        If mIdManu Is Nothing Then
+            mIdManu = Me.Dev.IdManuNor
+            mIdDev = Me.Dev.IdDevNor
+        End If
+        manu = mIdManu
+        dev = mIdDev
         Return If(Cancel, gRes.Cancel, gRes.OK)
     End Function
 

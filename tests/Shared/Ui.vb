@@ -86,6 +86,17 @@ Public Module Ui
         tm.Stop()
     End Sub
 
+    ''' <summary>Opens the tab that holds the button, as a user must, and clicks it.</summary>
+    Public Sub Click(ByVal b As Button)
+        Dim c As Control = b.Parent
+        While Not TypeOf c Is TabPage
+            c = c.Parent
+        End While
+        CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+        Application.DoEvents()
+        b.PerformClick()
+    End Sub
+
     Public Function TempDir() As String
         Dim d As String = IO.Path.Combine(IO.Path.GetTempPath(), "up2013-" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(d)

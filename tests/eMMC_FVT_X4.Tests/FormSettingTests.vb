@@ -46,17 +46,6 @@ Public Class FormSettingTests
         tm.Stop()
     End Sub
 
-    ''' <summary>Opens the tab that holds the button, as a user must, and clicks it.</summary>
-    Private Shared Sub Click(ByVal b As Button)
-        Dim c As Control = b.Parent
-        While Not TypeOf c Is TabPage
-            c = c.Parent
-        End While
-        CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
-        Application.DoEvents()
-        b.PerformClick()
-    End Sub
-
     ''' <summary>Runs the job the dialog asked for, as the host does, and tells whether it asks to show it again.</summary>
     Private Function RunRequest(ByVal app As ClassApp) As Boolean
         mShowAgain = False
