@@ -158,4 +158,26 @@ Public Class FormAppTests
                 Assert.Equal(&H10800 - 14, buf.Length)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SettingsOkIsFollowedByTheNextAutoProgram()
+        Sta(Sub()
+                Dim frm = Start()
+                InSettings(Function(s)
+                               s.CheckBoxenErase.Checked = False
+                               Return s.ButtonOk
+                           End Function)
+                frm.txtInfo.Clear()
+                frm.tsbNormalAutoProgram.PerformClick()
+                Assert.True(Logged(frm, "自动编程完成"), frm.txtInfo.Text)
+                Assert.DoesNotContain("正在整片擦除器件", frm.txtInfo.Text)
+                InSettings(Function(s)
+                               s.CheckBoxenErase.Checked = True
+                               Return s.ButtonOk
+                           End Function)
+                frm.txtInfo.Clear()
+                frm.tsbNormalAutoProgram.PerformClick()
+                Assert.True(Logged(frm, "正在整片擦除器件"), frm.txtInfo.Text)
+            End Sub)
+    End Sub
 End Class

@@ -89,10 +89,10 @@ Public Module Ui
     ''' <summary>Opens the tab that holds the button, as a user must, and clicks it.</summary>
     Public Sub Click(ByVal b As Button)
         Dim c As Control = b.Parent
-        While Not TypeOf c Is TabPage
+        While c IsNot Nothing AndAlso Not TypeOf c Is TabPage
             c = c.Parent
         End While
-        CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
+        If c IsNot Nothing Then CType(c.Parent, TabControl).SelectedTab = CType(c, TabPage)
         Application.DoEvents()
         b.PerformClick()
     End Sub
