@@ -39,46 +39,38 @@ Public Class EmmcJobTests
         Dim extcsd(511) As Byte
         extcsd(192) = 8
         IO.File.WriteAllBytes(files(1), extcsd)
-        Sta(Sub()
-                Dim dll As New UP2013DLL.ClassDll
-                dll.GetDat()
-                Dim opt = dll.Opt
-                opt.OperType = "OpenFile"
-                Dim frm As New UP2013FILE.FormFile
-                AddHandler frm.ReportApp, AddressOf Collect
-                frm.Opt = opt
-                frm.Dev = dll.Dev
-                frm.Show()
-                Application.DoEvents()
-                frm.dgvOpen.Item(3, 0).Value = files(0)
-                frm.dgvOpen.Item(3, 1).Value = files(1)
-                mReps.Clear()
-                frm.ButtonOk.PerformClick()
-                Assert.True(WaitFor(Function() Reps().Any(Function(r) r.Contains("RefreshDeviceInfo"))))
-            End Sub)
+        InFileDialog("OpenFile", Sub(frm)
+                                     frm.dgvOpen.Item(3, 0).Value = files(0)
+                                     frm.dgvOpen.Item(3, 1).Value = files(1)
+                                 End Sub)
     End Sub
 
     ''' <summary>Saves the buffers as an image with FormFile's Save Image tab.</summary>
     Private Function SaveImage() As String
         Dim img = IO.Path.Combine(TempDir(), "fw.img")
+        InFileDialog("SaveImage", Sub(frm) frm.TextBoxSaveImg.Text = img)
+        Return img
+    End Function
+
+    ''' <summary>Shows 003's dialog for oper as the main program does, fills it in and clicks Ok.</summary>
+    Private Sub InFileDialog(ByVal oper As String, ByVal fill As Action(Of UP2013FILE.FormFile))
         Sta(Sub()
                 Dim dll As New UP2013DLL.ClassDll
                 dll.GetDat()
                 Dim opt = dll.Opt
-                opt.OperType = "SaveImage"
+                opt.OperType = oper
                 Dim frm As New UP2013FILE.FormFile
                 AddHandler frm.ReportApp, AddressOf Collect
                 frm.Opt = opt
                 frm.Dev = dll.Dev
                 frm.Show()
                 Application.DoEvents()
-                frm.TextBoxSaveImg.Text = img
+                fill(frm)
                 mReps.Clear()
                 frm.ButtonOk.PerformClick()
                 Assert.True(WaitFor(Function() Reps().Any(Function(r) r.Contains("RefreshDeviceInfo"))))
             End Sub)
-        Return img
-    End Function
+    End Sub
 
     Private Function NewApp(Optional ByVal ini As Func(Of ModuleApp.AppIniStructure, ModuleApp.AppIniStructure) = Nothing) As ClassApp
         Dim app As New ClassApp
