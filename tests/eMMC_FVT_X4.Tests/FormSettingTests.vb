@@ -18,6 +18,7 @@ Public Class FormSettingTests
         AddHandler app.ReportApp, Sub(r) If Split(r, "//")(1) = "ShowAppSetting" Then mShowAgain = True
         app.GetDev(True)
         app.GetOpt(True)
+        IO.File.Delete(mIni)
         app.GetAppIni(True)
         app.Opt = app.Opt
         Return app
@@ -61,7 +62,7 @@ Public Class FormSettingTests
     End Function
 
     <Fact>
-    Public Sub OkSavesTheIniTheBufferIniAndTheExtcsdBytes()
+    Public Sub OkSavesTheIniTheBufferIniAndTheExtcsdBytesThatTheNextJobFollows()
         Sta(Sub()
                 Dim app = NewApp()
                 Dim frm = Dialog(app)
@@ -75,7 +76,25 @@ Public Class FormSettingTests
                 Assert.False(Ini(app).enVerify)
                 Assert.True(IO.File.Exists(mBuf & "\BUFFER0.ini"))
                 Assert.Equal(&H48, IO.File.ReadAllBytes(mBuf & "\buffer1.buf")(179))
+                frm = Dialog(app)
+                ShowAndDo(frm, Sub()
+                                   frm.CheckBoxErase.Checked = False
+                                   frm.ButtonOk.PerformClick()
+                               End Sub)
+                Dim reps As New List(Of String)
+                AddHandler app.ReportApp, Sub(r)
+                                              SyncLock reps
+                                                  reps.Add(r)
+                                              End SyncLock
+                                          End Sub
                 app.GetAppIni(True)
+                app.FlashDoWork("AutoProgram")
+                Assert.True(WaitFor(Function()
+                                        SyncLock reps
+                                            Return reps.Any(Function(r) Split(r, "//")(1) = "StopProgram")
+                                        End SyncLock
+                                    End Function))
+                Assert.DoesNotContain(reps, Function(r) r.Contains("Erasing"))
             End Sub)
     End Sub
 
