@@ -248,6 +248,8 @@ Partial Public Class FormApp
 
     ''' <summary>The settings dialog's requests (Pick, Self-check, FinishSetApp) run as ClassFlash jobs.</summary>
     Private Sub SettingReport(ByVal rep As String) Handles frmSetting.ReportApp
+        ' FinishSetApp's summary lists the ini that OK has just saved.
+        clsApp.GetAppIni(True)
         clsApp.FlashDoWork(Split(rep, "//")(1))
     End Sub
 

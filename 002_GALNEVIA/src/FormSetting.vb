@@ -797,7 +797,7 @@ Public Class FormSetting
             Return True
         End If
         Dim EuiFileName As String = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
-        Dim Programmer As String = "Programmer01"
+        Dim Programmer As String = "01"
         Dim EuiKeyName() As String = {"UsbConnect", "PGMADR", "EUIC", "ECNT", "PVER"}
         Dim CurrentProgrammer As Integer
 
@@ -849,7 +849,7 @@ Public Class FormSetting
     Private Function InitEui64Ini() As Boolean
         Dim EuiFileName As String = Strings.Left(mOpt.BufferPath, mOpt.BufferPath.Length - 4) & "\INI\" & "MCU_SSC1650_EUI64.ini"
         Dim IniExists As Boolean = File.Exists(EuiFileName)
-        Dim Programmer As String = "01"
+        Dim Programmer As String = "Programmer01"
         Dim EuiKeyName() As String = {"UsbConnect", "PGMADR", "EUIC", "ECNT", "PVER"}
         Dim CurrentProgrammer As Integer
         Dim PgmAdr As String
@@ -882,13 +882,16 @@ Public Class FormSetting
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ButtonEUI64_Pick.Click
         ' Hides instead of closing, so FormClosed does not run, app.info is not written and
         ' FinishSetApp is not sent. The host only gets this request.
+        ' Under Mono only a closing dialog enables again the windows that ShowDialog disabled.
         AppComm("Eui64ReadBySetting")
         Me.Hide()
+        For Each f As Form In Application.OpenForms : f.Enabled = True : Next
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles ButtonEUI64_Selfcheck.Click
         AppComm("Eui64SelfCheckBySetting")
         Me.Hide()
+        For Each f As Form In Application.OpenForms : f.Enabled = True : Next
     End Sub
 
     Private Sub ComboUserBlockEnd_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles ComboUserBlockEnd.SelectedIndexChanged

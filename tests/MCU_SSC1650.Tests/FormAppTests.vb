@@ -90,6 +90,9 @@ Public Class FormAppTests
                 InSettings(Function(s) s.ButtonEUI64_Pick)
                 Assert.True(Logged(frm, "EUI-64"), frm.txtInfo.Text)
                 Assert.True(Logged(frm, "读取成功"), frm.txtInfo.Text)
+                Assert.True(frm.tsbNormalReadFlashAll.Enabled, "the window stays disabled")
+                frm.tsbNormalReadFlashAll.PerformClick()
+                Assert.True(Logged(frm, "读取器件完成"), frm.txtInfo.Text)
             End Sub)
     End Sub
 
@@ -167,6 +170,7 @@ Public Class FormAppTests
                                s.CheckBoxenErase.Checked = False
                                Return s.ButtonOk
                            End Function)
+                Assert.True(Logged(frm, "整片擦除 = False"), frm.txtInfo.Text)
                 frm.txtInfo.Clear()
                 frm.tsbNormalAutoProgram.PerformClick()
                 Assert.True(Logged(frm, "自动编程完成"), frm.txtInfo.Text)

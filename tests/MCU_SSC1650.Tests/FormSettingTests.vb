@@ -53,4 +53,21 @@ Public Class FormSettingTests
                 Assert.True(ini.CheckId)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Eui64FileKeepsItsValuesAndEuicModeShowsThem()
+        Sta(Sub()
+                Dim eui As String = gcBasePath & "\INI\MCU_SSC1650_EUI64.ini"
+                IO.File.WriteAllText(eui, "[Programmer01]" & vbCrLf & "PGMADR=05" & vbCrLf & "EUIC=563412" & vbCrLf)
+                Dim frm = Dialog(NewApp())
+                frm.CheckBoxEUI64Write.Checked = True
+                frm.RadioButtonEui64ValueGetMode1.Checked = True
+                frm.RadioButtonEui64ValueGetMode0.Checked = True
+                Assert.Equal("123456", frm.ComboBoxEui64Value3BStart.Text)
+                frm.ButtonCancel.PerformClick()
+                Dim text = IO.File.ReadAllText(eui)
+                Assert.Contains("PGMADR=05", text)
+                Assert.Contains("EUIC=563412", text)
+            End Sub)
+    End Sub
 End Class
