@@ -24,13 +24,15 @@ Module Program
         Select Case w(0)
             Case "file"
                 ShowFile(If(w.Length > 1, w(1), "OpenFile"))
+            Case "CreateBuffer", "CalcCheckSum"
+                ShowFile("OpenFile", w(0))
             Case "setting"
                 ShowSetting()
             Case "CheckId", "AutoProgram", "ReadFlash", "BlankFlash", "EraseFlash", "ProgramFlash", "VerifyFlash"
                 RunJob(NewApp(), w(0))
             Case ""
             Case Else
-                Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject, " &
+                Console.WriteLine("commands: file OpenFile|SaveFile|OpenImage|SaveImage|OpenProject|SaveProject, CreateBuffer, CalcCheckSum, " &
                                   "CheckId, AutoProgram, ReadFlash, BlankFlash, EraseFlash, ProgramFlash, VerifyFlash, setting")
         End Select
     End Sub
@@ -41,8 +43,11 @@ Module Program
         If s(1) = "RefreshDeviceInfo" OrElse s(1) = "StopProgram" OrElse s(1) = "ShowAppSetting" OrElse s(2).StartsWith("2++") OrElse s(2) = CInt(gRes.Fail).ToString OrElse s(2) = CInt(gRes.Cancel).ToString Then mDone = True
     End Sub
 
-    ''' <summary>Shows the file dialog for oper; after OK waits for its job and prints the checksums.</summary>
-    Private Sub ShowFile(ByVal oper As String)
+    ''' <summary>
+    ''' Shows the file dialog for oper, or runs job (CreateBuffer, CalcCheckSum) on it as the main
+    ''' program does; after OK or the job waits for its end and prints the checksums.
+    ''' </summary>
+    Private Sub ShowFile(ByVal oper As String, Optional ByVal job As String = "")
         Dim dll As New UP2013DLL.ClassDll
         dll.GetDat()
         Dim opt As gOptionStructure = dll.Opt
@@ -52,12 +57,16 @@ Module Program
         frm.Opt = opt
         frm.Dev = dll.Dev
         mDone = False
-        frm.ShowDialog()
-        While frm.Ok AndAlso Not mDone
+        Select Case job
+            Case "CreateBuffer" : frm.CreateBuffer()
+            Case "CalcCheckSum" : frm.CalcCheckSum(True)
+            Case Else : frm.ShowDialog()
+        End Select
+        While (frm.Ok OrElse job <> "") AndAlso Not mDone
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
-        Console.WriteLine("Ok: " & frm.Ok)
+        If job = "" Then Console.WriteLine("Ok: " & frm.Ok)
         For Each c As String In frm.Opt.ChecksumValue
             If c <> "" Then Console.WriteLine("Checksum " & c)
         Next

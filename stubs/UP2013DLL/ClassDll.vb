@@ -9,7 +9,8 @@
 ' C3 (self-check) returns 78 56 34 12 once the main array is programmed and the protect byte
 ' A5 is at 7C2h. The adapter on the programmer and the NOR chip in it are those of the first
 ' device the host selects; a later device with another adapter or ID does not fit them. A chip
-' is in the socket (Touched) unless a test takes it out; no key is ever pressed.
+' is in the socket (Touched) unless a test takes it out, or the environment variable
+' UP2013_SOCKET=empty starts the socket empty; no key is ever pressed.
 ' Each of the four sockets also holds an eMMC: CID from the device's IdManuNand/IdDevNand, an
 ' EXT_CSD built from the device's sizes, and the areas USER, BOOT1, BOOT2, RPMB and GPP1-4 kept
 ' in 4 KiB chunks, so unwritten space costs nothing and reads as erased (00h).
@@ -22,7 +23,7 @@ Public Class ClassDll
     Public Event ReportDll(ByVal r As String)
 
     ''' <summary>Whether the chip touches the socket's pins; a test may take it out.</summary>
-    Public Shared Property Touched As Boolean = True
+    Public Shared Property Touched As Boolean = Environment.GetEnvironmentVariable("UP2013_SOCKET") <> "empty"
     Private Shared mAdapter, mIdManu, mIdDev As String
 
     Private Shared ReadOnly mMain As Byte() = Filled(&H10000)
