@@ -11,16 +11,36 @@ Public Module Ui
 
     Private ReadOnly mWork As New Concurrent.BlockingCollection(Of Action)
     Private mThread As Threading.Thread
+    Private mDied As Exception
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+
+    ''' <summary>
+    ''' Opens a connection to the X server and keeps it for the whole run. An X server resets when
+    ''' its last client leaves and drops a client that connects meanwhile; libgdiplus opens and
+    ''' closes the display just before WinForms opens it, which then fails for good in this process.
+    ''' </summary>
+    Private Sub HoldDisplay()
+        For i As Integer = 1 To 50
+            If XOpenDisplay(IntPtr.Zero) <> IntPtr.Zero Then Return
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
 
     ''' <summary>Runs body on the one UI thread that all tests share, as a program has one.</summary>
     Public Sub Sta(ByVal body As Action)
         SyncLock mWork
             If mThread Is Nothing Then
                 mThread = New Threading.Thread(Sub()
-                                                   Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                                                   For Each a As Action In mWork.GetConsumingEnumerable()
-                                                       a()
-                                                   Next
+                                                   Try
+                                                       HoldDisplay()
+                                                       Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                                       For Each a As Action In mWork.GetConsumingEnumerable()
+                                                           a()
+                                                       Next
+                                                   Catch ex As Exception
+                                                       mDied = ex
+                                                   End Try
                                                End Sub)
                 mThread.IsBackground = True
                 mThread.SetApartmentState(Threading.ApartmentState.STA)
@@ -40,7 +60,9 @@ Public Module Ui
                       Next
                       done.Set()
                   End Sub)
-        done.WaitOne()
+        While Not done.WaitOne(100)
+            If mDied IsNot Nothing Then Throw New Exception("The UI thread died: " & mDied.ToString)
+        End While
         If err IsNot Nothing Then Throw New Exception(err.ToString)
     End Sub
 

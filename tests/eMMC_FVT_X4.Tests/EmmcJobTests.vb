@@ -181,6 +181,15 @@ Public Class EmmcJobTests
         Assert.True(cancelled)
         Assert.StartsWith("2++", Split(rep, "//")(2))
         Assert.DoesNotContain(Reps(), Function(r) r.Contains("Read device completed"))
+        ' No StopProgram follows a cancel: wait until the unwinding job has closed buffer.par.
+        Assert.True(WaitFor(Function()
+                                Try
+                                    IO.File.Open(mBuf & "\buffer.par", IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.None).Dispose()
+                                    Return True
+                                Catch ex As IO.IOException
+                                    Return False
+                                End Try
+                            End Function))
     End Sub
 
     <Fact>
