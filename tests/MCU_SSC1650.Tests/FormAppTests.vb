@@ -21,28 +21,21 @@ Public Class FormAppTests
         Return WaitFor(Function() frm.txtInfo.Text.Contains(text), 30)
     End Function
 
-    Private Shared Function Touch() As UP2013TOUCH.FormTouch
-        Dim t As UP2013TOUCH.FormTouch = Nothing
-        WaitFor(Function()
-                    t = Application.OpenForms.OfType(Of UP2013TOUCH.FormTouch).FirstOrDefault(Function(f) f.Visible)
-                    Return t IsNot Nothing
-                End Function, 30)
-        Return t
-    End Function
-
-    <Fact>
-    Public Sub TouchBoxMakesTheJobWaitUntilTouchOk()
+    ''' <summary>With the chip out of its socket and Touch ticked, starts Check ID and hands the touch window that it waits in to act.</summary>
+    Private Sub WhileTouchWaits(ByVal act As Action(Of FormApp, UP2013TOUCH.FormTouch))
         Sta(Sub()
                 Dim frm = Start()
                 UP2013DLL.ClassDll.Touched = False
                 Try
                     frm.CheckBoxTouch.Checked = True
                     frm.tsbNormalCheckFlashId.PerformClick()
-                    Dim t = Touch()
+                    Dim t As UP2013TOUCH.FormTouch = Nothing
+                    WaitFor(Function()
+                                t = Application.OpenForms.OfType(Of UP2013TOUCH.FormTouch).FirstOrDefault(Function(f) f.Visible)
+                                Return t IsNot Nothing
+                            End Function, 30)
                     Assert.NotNull(t)
-                    Assert.False(frm.txtInfo.Text.Contains("检查器件完成"))
-                    t.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
-                    Assert.True(Logged(frm, "检查器件完成"), frm.txtInfo.Text)
+                    act(frm, t)
                 Finally
                     UP2013DLL.ClassDll.Touched = True
                     frm.CheckBoxTouch.Checked = False
@@ -51,22 +44,21 @@ Public Class FormAppTests
     End Sub
 
     <Fact>
+    Public Sub TouchBoxMakesTheJobWaitUntilTouchOk()
+        WhileTouchWaits(Sub(frm, t)
+                            Assert.False(frm.txtInfo.Text.Contains("检查器件完成"))
+                            t.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                            Assert.True(Logged(frm, "检查器件完成"), frm.txtInfo.Text)
+                        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CancelEndsAJobThatWaits()
-        Sta(Sub()
-                Dim frm = Start()
-                UP2013DLL.ClassDll.Touched = False
-                Try
-                    frm.CheckBoxTouch.Checked = True
-                    frm.tsbNormalCheckFlashId.PerformClick()
-                    Assert.NotNull(Touch())
-                    frm.tsbNormalCancelAll.PerformClick()
-                    Assert.True(Logged(frm, "用户取消"), frm.txtInfo.Text)
-                    Assert.False(frm.txtInfo.Text.Contains("检查器件完成"))
-                Finally
-                    UP2013DLL.ClassDll.Touched = True
-                    frm.CheckBoxTouch.Checked = False
-                End Try
-            End Sub)
+        WhileTouchWaits(Sub(frm, t)
+                            frm.tsbNormalCancelAll.PerformClick()
+                            Assert.True(Logged(frm, "用户取消"), frm.txtInfo.Text)
+                            Assert.False(frm.txtInfo.Text.Contains("检查器件完成"))
+                        End Sub)
     End Sub
 
     ''' <summary>Opens the settings dialog from the toolbar and clicks one of its buttons.</summary>
