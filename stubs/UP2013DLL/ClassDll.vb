@@ -154,7 +154,7 @@ Public Class ClassDll
         Return gRes.OK
     End Function
 
-    ''' <summary>Every pin the device uses is in contact.</summary>
+    ''' <summary>Every pin the device uses is in contact while the chip is in its socket (Touched).</summary>
     Public Function ReadTouch(ByVal pins() As Byte) As gRes
         Array.Clear(pins, 0, pins.Length)
         If Touched AndAlso Dev.PinTouch IsNot Nothing Then Array.Copy(Dev.PinTouch, pins, Math.Min(pins.Length, Dev.PinTouch.Length))
