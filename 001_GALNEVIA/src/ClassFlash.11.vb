@@ -79,7 +79,12 @@ Partial Friend Class ClassFlash
         ' Files are opened only after the area select, so the cancel returns above leave nothing
         ' open. FileShare.Read lets other readers open the same files.
         fsBuffer = New System.IO.FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
-        fsImage = New System.IO.FileStream(mArea.ParFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+        Try
+            fsImage = New System.IO.FileStream(mArea.ParFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read)
+        Catch
+            fsBuffer.Close()
+            Throw
+        End Try
         isSuccess = True
         ' Fill pattern for parts that are not normal data. With ERASED_MEM_CONT = 0 every byte is
         ' &HFF, which matches the "FFh" label in the summary.
@@ -389,10 +394,10 @@ Partial Friend Class ClassFlash
         Dim cntBlock As Integer
 
         For cur = addr To addrEnd Step blockSize
-            If cur + blockSize > addrEnd Then blockSize = addrEnd - cur + 1
             ' Turns the address into a block index. With blockSize &H10000, address &H30000 is
             ' block 3.
             cntBlock = cur \ blockSize
+            If cur + blockSize > addrEnd Then blockSize = addrEnd - cur + 1
             res = clsDll.eMmcFastVerifyBlock(buf, cntBlock, 1, blockSize, pageSize, Md, Rmd)
             If isCancel(res) Then Return res
             ReportErrorMd(Lang("校验错误在 " & mAreaName(area) & ", 地址: ", "Verify error at " & mAreaName(area) & ", address ") & Hex(cur) & "h.")
@@ -416,10 +421,10 @@ Partial Friend Class ClassFlash
         Dim cntBlockRaw, cntBlock As Integer
 
         For cur = addr To addrEnd Step blockSize
-            If cur + blockSize > addrEnd Then blockSize = addrEnd - cur + 1
             ' Offset &H20000 with blockSize &H10000 is file block 2.
             cntBlockRaw = addrBuffer \ blockSize
             cntBlock = cur \ blockSize
+            If cur + blockSize > addrEnd Then blockSize = addrEnd - cur + 1
             res = clsDll.eMmcFastVerifyBlock(fs, cntBlockRaw, cntBlock, 1, blockSize, pageSize, Md, Rmd)
             If isCancel(res) Then Return res
             ReportErrorMd(Lang("校验错误在 " & mAreaName(area) & ", 地址: ", "Verify error at " & mAreaName(area) & ", address ") & Hex(cur) & "h.")
