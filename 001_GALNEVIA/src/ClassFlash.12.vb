@@ -295,6 +295,11 @@ Partial Friend Class ClassFlash
                         passVerifyAddress = eAddr + &H100000 - 1
                     End If
                     result = eMmcFastVerify(bufferFs, dataEndBuffer, eAddr, passVerifyAddress, dataSize, addrBufferSize, area, False)
+                    If result <> gRes.Succeed Then
+                        bufferFs.Close()
+                        fs.Close()
+                        Return False
+                    End If
                 End If
 
                 clsImg.ImgAddress += 0
