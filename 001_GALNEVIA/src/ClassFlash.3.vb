@@ -700,7 +700,9 @@ Partial Friend Class ClassFlash
         i = StartProgram()
         If i Then
             i = CheckDevice(False)
-            i = ReadEmmcExtcsd()
+            If i Then
+                i = ReadEmmcExtcsd()
+            End If
         End If
         StopProgram(i)
 
@@ -770,7 +772,9 @@ Partial Friend Class ClassFlash
             Me.mRep.Res = gRes.gReady
             i = CheckDevice(False)
 
-            i = SetBootRpmbSize(True)
+            If i Then
+                i = SetBootRpmbSize(True)
+            End If
         End If
         StopProgram(i)
         mRep.Oper = "ShowAppSetting"
