@@ -115,6 +115,7 @@ Partial Friend Class ClassFlash
         ' Index 155 is written last, after every setting, and then power is cycled. The new layout
         ' only takes effect after that restart.
         _res = clsDll.emmcWriteExtCsd(155, &H1)
+        If isCancel(_res) Then Return False
         _res = clsDll.PowerOff() : If isCancel(_res) Then Return False
         _res = clsDll.PowerOn(False) : If isCancel(_res) Then Return False
         _res = clsDll.ResetHard() : If isCancel(_res) Then Return False
@@ -304,6 +305,7 @@ Partial Friend Class ClassFlash
 #End Region
         ' As in the GPP flow, index 155 is written last and followed by a power cycle.
         _res = clsDll.emmcWriteExtCsd(155, &H1)
+        If isCancel(_res) Then Return False
         _res = clsDll.PowerOff() : If isCancel(_res) Then Return False
         _res = clsDll.PowerOn(False) : If isCancel(_res) Then Return False
         _res = clsDll.ResetHard() : If isCancel(_res) Then Return False
