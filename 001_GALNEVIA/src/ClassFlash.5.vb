@@ -23,7 +23,7 @@ Partial Class ClassFlash
 
         If mAppIni.enSetUserRel = False And mAppIni.enSetUserSlc = False And _
                               mAppIni.enSetGppSize(0) = False And mAppIni.enSetGppSize(1) = False And mAppIni.enSetGppSize(2) = False And mAppIni.enSetGppSize(3) = False And _
-                              mAppIni.enExtcsd(136) = False And mAppIni.enExtcsd(136) = False And mAppIni.enExtcsd(136) = False And mAppIni.enExtcsd(136) = False And _
+                              mAppIni.enExtcsd(136) = False And mAppIni.enExtcsd(137) = False And mAppIni.enExtcsd(138) = False And mAppIni.enExtcsd(139) = False And _
                               mAppIni.enExtcsd(140) = False And mAppIni.enExtcsd(141) = False And mAppIni.enExtcsd(142) = False And mAppIni.enExtcsd(167) = False Then
             'User don't set area
             Return True
@@ -307,6 +307,7 @@ Partial Class ClassFlash
                 Continue For
             End If
 
+            mArray.Clear()
             If mAppIni.enSetGppSize(0) Then
                 ' GP sizes are compared byte for byte with the ini values. Any mismatch drops the
                 ' socket.
@@ -561,6 +562,11 @@ Partial Class ClassFlash
                 End If
             End If
         Next
+
+        If Md = 0 Then
+            ReportError(Lang("配置失败", "Set failure"), Lang("配置分区失败!", "Set Partitions failure."))
+            Return False
+        End If
 
         ReportSuccess(Lang("配置完成", "Set success"), Lang("配置分区完成", "Setting Partitions size completed."))
         Return True
