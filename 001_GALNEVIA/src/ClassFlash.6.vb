@@ -541,7 +541,7 @@ Partial Friend Class ClassFlash
                 UpdateBufferPar(True, 0, sType, sAddr, sAttr)
                 Return True
             Catch eer As Exception
-                Return False
+                fr.Close() : Return False
             End Try
 
         Catch ex As Exception
