@@ -40,7 +40,7 @@ Partial Friend Class ClassFlash
 
                 areaSize = mEMMC(0).AreaSize(area)
                 blockSize = mDev.SizeNandBlock(0)
-                tips = areaName
+                tips = areaName & tips
                 ' The user area depends only on the setting, while the other areas also need a
                 ' non-zero size.
                 Return mAppIni.AcArea(EMMCAREA.USER)
@@ -151,9 +151,9 @@ Partial Friend Class ClassFlash
         ' When parsing after read is off, no file is opened. EndWriteParFile_AfterRead returns
         ' early on the same flag, so the flag must not change between the two calls.
         If Not mAppIni.enParseDataAfterRead Then Return True
-        ' OpenOrCreate does not truncate, so bytes beyond what is written keep an existing file's
-        ' old content.
-        mfp = New FileStream(mOpt.BufferPath & "\buffer.par", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
+        ' Create truncates an existing file, so no bytes of its old content remain beyond what is
+        ' written.
+        mfp = New FileStream(mOpt.BufferPath & "\buffer.par", FileMode.Create, FileAccess.Write, FileShare.Write)
         clsImg.fsImg = mfp
         clsImg.Ver = 1
         clsImg.Dev = mDev
@@ -436,7 +436,7 @@ Partial Friend Class ClassFlash
             emmc(i).PARTITIONING_EN = emmc(i).PARTITIONING_SUPPORT And 1   '1: Partitioning is supported, 0: Partitioning is not supported
             emmc(i).MAX_ENH_SIZE_MULT = extcsd(i, 159) * 65536 + extcsd(i, 158) * 256 + extcsd(i, 157)  '= (Max. User Enhanced Area Size * HC_WP_GRP_SIZE * HC_ERASE_GRP_SIZE * 512kByte)
             emmc(i).MaxEnhUserSize = emmc(i).MAX_ENH_SIZE_MULT * emmc(i).HC_WP_GRP_SIZE * emmc(i).HC_ERASE_GRP_SIZE * 512 * 1024 'Max. User Enhanced Area Size
-            emmc(i).ENH_SIZE_MULT = extcsd(i, 145) * 65536 + extcsd(i, 144) * 256 + extcsd(i, 143)    '= (Enhanced Area Size * HC_WP_GRP_SIZE * HC_ERASE_GRP_SIZE * 512kB)
+            emmc(i).ENH_SIZE_MULT = extcsd(i, 142) * 65536 + extcsd(i, 141) * 256 + extcsd(i, 140)    '= (Enhanced Area Size * HC_WP_GRP_SIZE * HC_ERASE_GRP_SIZE * 512kB)
             emmc(i).EnhUserSize = emmc(i).ENH_SIZE_MULT * emmc(i).HC_WP_GRP_SIZE * emmc(i).HC_ERASE_GRP_SIZE * 512 * 1024 'ENH_SIZE_MULT * HC_WP_GRP_SIZE * HC_ERASE_GRP_SIZE * 512kByte
             emmc(i).ENH_START_ADDR = extcsd(i, 139) * &H1000000 + extcsd(i, 138) * &H10000 + extcsd(i, 137) * &H100 + extcsd(i, 136)
             ' ENH_START_ADDR counts 512-byte sectors, and this converts it to bytes.
