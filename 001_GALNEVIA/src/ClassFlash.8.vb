@@ -77,7 +77,7 @@ Partial Friend Class ClassFlash
                             mArea.AreaSize(i) = DevSize
                         End If
 
-                        If mArea.EmmcAreaSizeMin(i) < DevSize Then
+                        If mArea.EmmcAreaSizeMin(i) = 0 Or mArea.EmmcAreaSizeMin(i) > DevSize Then
                             mArea.EmmcAreaSizeMin(i) = DevSize
                         End If
 
