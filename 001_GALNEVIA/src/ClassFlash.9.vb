@@ -357,6 +357,7 @@ Partial Friend Class ClassFlash
             Return True
         Catch ex As Exception
             fs.Close()
+            ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", ", "Read failure at " & mAreaName(area) & ", ") & ex.Message)
             Return False
         End Try
     End Function
@@ -399,7 +400,7 @@ Partial Friend Class ClassFlash
             Dim checksum As Long = 0
             Dim isVBGA As Boolean = False
             ' The VBGA169P adapter reads straight into the buffer file. Other adapters read
-            ' into buf and only classify its content.
+            ' into buf, classify its content and then write it to the buffer file.
             If mDev.Adapter = "VBGA169P" Then
                 isVBGA = True
             End If
@@ -417,6 +418,7 @@ Partial Friend Class ClassFlash
                 Else
                     '读出部分数据到缓冲
                     res = clsDll.ReadNand(buf, red, blockLen, pageSize, 1)
+                    IsTag1 = False : IsTag2 = False : IsGo = False
                     '解析部分数据
                     For i = 0 To blockLen - 1
                         Select Case buf(i)
@@ -431,6 +433,10 @@ Partial Friend Class ClassFlash
                         pageCount = 0
                     Else
                         pageCount = &HFF
+                    End If
+                    If res = gRes.PASS Then
+                        fs.Seek(red, SeekOrigin.Begin)
+                        fs.Write(buf, 0, blockLen)
                     End If
                 End If
                 If isCancel(res) Then
@@ -461,6 +467,7 @@ Partial Friend Class ClassFlash
             Return True
         Catch ex As Exception
             fs.Close()
+            ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", ", "Read failure at " & mAreaName(area) & ", ") & ex.Message)
             Return False
         End Try
     End Function
@@ -489,9 +496,8 @@ Partial Friend Class ClassFlash
             mbit = 2 ^ card
             If (Md And mbit) = 0 Then Continue For
             If area = 0 And mAppIni.enEraseUserAllSize = False Then
-                ' eraseStart was just ReDim'd, so it is 0 here. A socket is therefore skipped
-                ' only when its area size is below 1.
-                If eraseStart(card) > mEMMC(card).AreaSize(area) - 1 Then Continue For
+                ' A socket is skipped when the configured start lies beyond its area size.
+                If mArea.StartAddress(area) > mEMMC(card).AreaSize(area) - 1 Then Continue For
                 eraseStart(card) = mArea.StartAddress(area)
                 ' eraseEnd is exclusive: the inclusive EndAddress plus 1, capped at this
                 ' socket's area size.
@@ -511,8 +517,9 @@ Partial Friend Class ClassFlash
             Elen = eraseEnd(card)
             bit = bit + mbit
         Next card
-        ' This removes the trailing ", ". At least one socket must be selected; with an empty
-        ' str the length is negative and Mid throws.
+        ' When every socket was skipped, there is nothing to erase.
+        If bit = 0 Then Return True
+        ' This removes the trailing ", ".
         str = mAreaName(area) & ", " & Mid(str, 1, str.Length - 2)
         If area = 0 And mAppIni.enEraseUserAllSize Then str = Lang("全部 ", "all ") & str
         If area = 0 Then tmpStr = Lang("正在擦除", "Erasing")
@@ -539,9 +546,9 @@ Partial Friend Class ClassFlash
         res = clsDll.eMmcErase(Flen \ pageLen, Elen \ pageLen, bit, Rmd)
         If isCancel(res) Then Return False
         ReportErrorMd(Lang("擦除错误在 " & mAreaName(area), "Erase error at " & mAreaName(area)))
-        ' When no socket is left in Md, the erase fails as a whole. Otherwise success is
-        ' reported for the remaining sockets.
-        If Md = 0 Then
+        ' When the command fails or no socket is left in Md, the erase fails as a whole.
+        ' Otherwise success is reported for the remaining sockets.
+        If res <> gRes.PASS OrElse Md = 0 Then
             ReportError(Lang("擦除失败", "Erase failure"), Lang("擦除失败在 " & mAreaName(area) & "", "Erase failure at " & mAreaName(area) & " ."))
             Return False
         End If
@@ -639,9 +646,9 @@ Partial Friend Class ClassFlash
         Dim f3 As Long = blockSize
         For read = addrStart To addrEnd Step blockSize
             If read + blockSize > addrEnd Then blockSize = addrEnd - read + 1
-            ' blockIndex is exact only when read is a multiple of blockSize: read &H4000 with
-            ' blockSize &H1000 gives block 4.
-            blockIndex = read \ blockSize
+            ' blockIndex is exact only when read is a multiple of the full block size: read
+            ' &H4000 with block size &H1000 gives block 4.
+            blockIndex = read \ f3
             res = clsDll.eMmcFastVerifyBlock(buf, blockIndex, 1, blockSize, pageSize, Me.Md, Rmd)
             If isCancel(res) Then Return res
             ReportErrorMd(Lang("查空失败在 " & mAreaName(area) & ", 地址: ", "Blank check failure at " & mAreaName(area) & ", address ") & Hex(read) & "h.")
