@@ -62,6 +62,7 @@ Partial Friend Class ClassFlash
             mRep.AppId = mOpt.AppId
             MdNc = mOpt.MdNcNow
             mLanguage = mOpt.Language
+            mDataSourceName = New String() {Lang("缓冲区", "Buffer"), Lang("镜像", "Image"), Lang("工程", "Project"), Lang("缓冲区", "Buffer")}
             ' Drops the last four characters of BufferPath and appends the ini path, e.g.
             ' "D:\Data\Buf.bin" gives "D:\Data\Buf\INI\eMMC_FVT_X4.ini". BufferPath must have at
             ' least four characters, or Left throws.
