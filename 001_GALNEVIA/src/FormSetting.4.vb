@@ -377,68 +377,73 @@ Partial Public Class FormSetting
 
         If mBusySelect = True Then Exit Sub
         mBusySelect = True
+        Try
 
 
-        If ComboBoxUserStartAddress.Text = "" Then
-            ' SelectAll lets the next keystroke replace the "0" instead of adding to it.
-            ComboBoxUserStartAddress.Text = "0"
-            ComboBoxUserStartAddress.SelectAll()
-        End If
-
-        If ComboBoxUserStartAddress.Text = "00" Then
-            ComboBoxUserStartAddress.Text = "0"
-        End If
-
-        Dim UserStartAddress, UserEndAddress, UserSize As Long
-        UserStartAddress = CLng("&H" & ComboBoxUserStartAddress.Text)
-        UserEndAddress = CLng("&H" & ComboBoxUserEndAddress.Text)
-
-        ' A start past the end is moved to 1 MiB below the end, or to 0 if there is less room than
-        ' that. For example, with an end of FFFFFFF, the start becomes FF00000 and the size 1 MiB.
-        If UserStartAddress > UserEndAddress Then
-            If UserEndAddress - &H100000 + 1 > 0 Then
-                UserStartAddress = UserEndAddress - &H100000 + 1
-            Else
-                UserStartAddress = 0
+            If ComboBoxUserStartAddress.Text = "" Then
+                ' SelectAll lets the next keystroke replace the "0" instead of adding to it.
+                ComboBoxUserStartAddress.Text = "0"
+                ComboBoxUserStartAddress.SelectAll()
             End If
-        End If
 
-        ' The text is written back only when the value changed, which avoids another TextChanged
-        ' pass.
-        If UserStartAddress <> CLng("&H" & ComboBoxUserStartAddress.Text) Then
-            ComboBoxUserStartAddress.Text = Hex(UserStartAddress)
-        End If
-        UserSize = (UserEndAddress - UserStartAddress + 1) \ 1048576
+            If ComboBoxUserStartAddress.Text = "00" Then
+                ComboBoxUserStartAddress.Text = "0"
+            End If
+
+            Dim UserStartAddress, UserEndAddress, UserSize As Long
+            UserStartAddress = CLng("&H" & ComboBoxUserStartAddress.Text)
+            UserEndAddress = CLng("&H" & ComboBoxUserEndAddress.Text)
+
+            ' A start past the end is moved to 1 MiB below the end, or to 0 if there is less room than
+            ' that. For example, with an end of FFFFFFF, the start becomes FF00000 and the size 1 MiB.
+            If UserStartAddress > UserEndAddress Then
+                If UserEndAddress - &H100000 + 1 > 0 Then
+                    UserStartAddress = UserEndAddress - &H100000 + 1
+                Else
+                    UserStartAddress = 0
+                End If
+            End If
+
+            ' The text is written back only when the value changed, which avoids another TextChanged
+            ' pass.
+            If UserStartAddress <> CLng("&H" & ComboBoxUserStartAddress.Text) Then
+                ComboBoxUserStartAddress.Text = Hex(UserStartAddress)
+            End If
+            UserSize = (UserEndAddress - UserStartAddress + 1) \ 1048576
 
 
-        If UserSize >= 0 Then
-            ComboBoxSelectUserSize.Text = Format(UserSize, "#0")
-        End If
-        ' Any change to the start address means a partial range, so the full-size read option is
-        ' cleared.
-        CheckBoxReadUserAllSize.Checked = False
+            If UserSize >= 0 Then
+                ComboBoxSelectUserSize.Text = Format(UserSize, "#0")
+            End If
+            ' Any change to the start address means a partial range, so the full-size read option is
+            ' cleared.
+            CheckBoxReadUserAllSize.Checked = False
+        Catch ex As Exception
+        End Try
         mBusySelect = False
 
     End Sub
     Private Sub ComboBoxUserStartAddress_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxUserStartAddress.LostFocus
         Dim UserStartAddress, UserEndAddress As Long
+        Try
+            UserStartAddress = CLng("&H" & ComboBoxUserStartAddress.Text)
+            UserEndAddress = CLng("&H" & ComboBoxUserEndAddress.Text)
 
-        UserStartAddress = CLng("&H" & ComboBoxUserStartAddress.Text)
-        UserEndAddress = CLng("&H" & ComboBoxUserEndAddress.Text)
+            ' The start address is rounded down to a 1 MiB boundary. For example, 123456 becomes
+            ' 100000.
+            If UserStartAddress Mod &H100000 > 0 Then
+                UserStartAddress = (UserStartAddress \ 1048576) * 1048576
+            End If
 
-        ' The start address is rounded down to a 1 MiB boundary. For example, 123456 becomes
-        ' 100000.
-        If UserStartAddress Mod &H100000 > 0 Then
-            UserStartAddress = (UserStartAddress \ 1048576) * 1048576
-        End If
+            ' A start address that leaves less than 1 MiB before the end address falls back to 0.
+            If UserStartAddress < 0 OrElse UserEndAddress < UserStartAddress + 1048576 - 1 Then UserStartAddress = 0
 
-        ' A start address that leaves less than 1 MiB before the end address falls back to 0.
-        If UserStartAddress < 0 OrElse UserEndAddress < UserStartAddress + 1048576 - 1 Then UserStartAddress = 0
-
-        ' Writing the text here raises TextChanged, which recalculates the shown size.
-        If UserStartAddress <> CLng("&H" & ComboBoxUserStartAddress.Text) Then
-            ComboBoxUserStartAddress.Text = Hex(UserStartAddress)
-        End If
+            ' Writing the text here raises TextChanged, which recalculates the shown size.
+            If UserStartAddress <> CLng("&H" & ComboBoxUserStartAddress.Text) Then
+                ComboBoxUserStartAddress.Text = Hex(UserStartAddress)
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
     Private Sub ComboBoxUserEndAddress_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxUserEndAddress.SelectedIndexChanged
 
