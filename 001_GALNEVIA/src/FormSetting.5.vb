@@ -15,43 +15,49 @@ Partial Public Class FormSetting
         ' Setting Text on the linked combo boxes raises their TextChanged handlers, and this flag
         ' stops them from updating each other in a loop. Every exit path must clear it.
         mBusySelect = True
-        If ComboBoxUserEndAddress.Text = "" Then
-            ' An empty box would make CLng parse a bare "&H" and throw. SelectAll lets the next
-            ' keystroke replace the zero.
-            ComboBoxUserEndAddress.Text = "0"
-            ComboBoxUserEndAddress.SelectAll()
-        End If
-        ' "00" appears when a digit is typed after an unselected zero.
-        If ComboBoxUserEndAddress.Text = "00" Then ComboBoxUserEndAddress.Text = "0"
-        Saddr = CLng("&H" & ComboBoxUserStartAddress.Text)
-        Eaddr = CLng("&H" & ComboBoxUserEndAddress.Text)
-        ' The end is corrected only when it has more hex digits than the start, so a value still
-        ' being typed is not overwritten. Example: with start 100000, an end of "2" is left as
-        ' typed.
-        If ComboBoxUserEndAddress.Text.Length > ComboBoxUserStartAddress.Text.Length Then
-            If Eaddr < Saddr Then Eaddr = Saddr + (1024 * 1024) - 1
-        End If
-        If Eaddr <> CLng("&H" & ComboBoxUserEndAddress.Text) Then ComboBoxUserEndAddress.Text = Hex(Eaddr)
-        ' Size in whole MB, truncated. Example: start 0 and end FFFFF give (FFFFF + 1) \ 100000 =
-        ' 1.
-        Msize = ((Eaddr - Saddr) + 1) \ (1024 * 1024)
-        ' A negative size leaves the size box unchanged.
-        If Msize >= 0 Then
-            ComboBoxSelectUserSize.Text = Format(Msize, "#0")
-        End If
+        Try
+            If ComboBoxUserEndAddress.Text = "" Then
+                ' An empty box would make CLng parse a bare "&H" and throw. SelectAll lets the next
+                ' keystroke replace the zero.
+                ComboBoxUserEndAddress.Text = "0"
+                ComboBoxUserEndAddress.SelectAll()
+            End If
+            ' "00" appears when a digit is typed after an unselected zero.
+            If ComboBoxUserEndAddress.Text = "00" Then ComboBoxUserEndAddress.Text = "0"
+            Saddr = CLng("&H" & ComboBoxUserStartAddress.Text)
+            Eaddr = CLng("&H" & ComboBoxUserEndAddress.Text)
+            ' The end is corrected only when it has more hex digits than the start, so a value still
+            ' being typed is not overwritten. Example: with start 100000, an end of "2" is left as
+            ' typed.
+            If ComboBoxUserEndAddress.Text.Length > ComboBoxUserStartAddress.Text.Length Then
+                If Eaddr < Saddr Then Eaddr = Saddr + (1024 * 1024) - 1
+            End If
+            If Eaddr <> CLng("&H" & ComboBoxUserEndAddress.Text) Then ComboBoxUserEndAddress.Text = Hex(Eaddr)
+            ' Size in whole MB, truncated. Example: start 0 and end FFFFF give (FFFFF + 1) \ 100000 =
+            ' 1.
+            Msize = ((Eaddr - Saddr) + 1) \ (1024 * 1024)
+            ' A negative size leaves the size box unchanged.
+            If Msize >= 0 Then
+                ComboBoxSelectUserSize.Text = Format(Msize, "#0")
+            End If
+        Catch ex As Exception
+        End Try
         mBusySelect = False
     End Sub
 
     Private Sub ComboBoxUserEndAddress_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxUserEndAddress.LostFocus
         Dim Saddr, Eaddr As Long
-        Saddr = CLng("&H" & ComboBoxUserStartAddress.Text)
-        Eaddr = CLng("&H" & ComboBoxUserEndAddress.Text)
-        ' Rounds the end down to the last byte of a whole 1 MB block, then enforces at least one
-        ' block past the start. Example: start 0 and end 150000 give (150001 \ 100000) * 100000 -
-        ' 1 = FFFFF.
-        If (Eaddr + 1) Mod (1024 * 1024) > 0 Then Eaddr = (((Eaddr + 1) \ (1024 * 1024)) * (1024 * 1024)) - 1
-        If Eaddr < (Saddr + (1024 * 1024) - 1) Then Eaddr = Saddr + (1024 * 1024) - 1
-        If Eaddr <> CLng("&H" & ComboBoxUserEndAddress.Text) Then ComboBoxUserEndAddress.Text = Hex(Eaddr)
+        Try
+            Saddr = CLng("&H" & ComboBoxUserStartAddress.Text)
+            Eaddr = CLng("&H" & ComboBoxUserEndAddress.Text)
+            ' Rounds the end down to the last byte of a whole 1 MB block, then enforces at least one
+            ' block past the start. Example: start 0 and end 150000 give (150001 \ 100000) * 100000 -
+            ' 1 = FFFFF.
+            If (Eaddr + 1) Mod (1024 * 1024) > 0 Then Eaddr = (((Eaddr + 1) \ (1024 * 1024)) * (1024 * 1024)) - 1
+            If Eaddr < (Saddr + (1024 * 1024) - 1) Then Eaddr = Saddr + (1024 * 1024) - 1
+            If Eaddr <> CLng("&H" & ComboBoxUserEndAddress.Text) Then ComboBoxUserEndAddress.Text = Hex(Eaddr)
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub ComboBoxSelectUserSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxSelectUserSize.SelectedIndexChanged
@@ -72,9 +78,12 @@ Partial Public Class FormSetting
             Exit Sub
         End If
         ' End = start + size MB - 1. Example: start 0 and size 4 give 3FFFFF.
-        ComboBoxUserEndAddress.Text = Hex(CLng("&H" & ComboBoxUserStartAddress.Text) + (CLng(ComboBoxSelectUserSize.Text) * 1024 * 1024) - 1)
-        ' An explicit size replaces the read-whole-area choice.
-        CheckBoxReadUserAllSize.Checked = False
+        Try
+            ComboBoxUserEndAddress.Text = Hex(CLng("&H" & ComboBoxUserStartAddress.Text) + (CLng(ComboBoxSelectUserSize.Text) * 1024 * 1024) - 1)
+            ' An explicit size replaces the read-whole-area choice.
+            CheckBoxReadUserAllSize.Checked = False
+        Catch ex As Exception
+        End Try
         mBusySelect = False
     End Sub
 
@@ -439,7 +448,7 @@ Partial Public Class FormSetting
         v = New gOptionStructure
         v.Vcc = 1
         v.VccIO = 1
-        GetOptInfo = GetOptInfo(v, mOpt, mDev)
+        GetOptInfo = GetOptInfo(mOpt, v, mDev)
     End Function
 
 
