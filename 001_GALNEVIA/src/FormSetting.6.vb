@@ -326,12 +326,11 @@ Partial Public Class FormSetting
 
         tmp = (extcsdComp(145) * &H10000 + extcsdComp(144) * &H100 + extcsdComp(143))
         ' The GPP size is a 3-byte count (bytes 143 to 145, low byte first) times bytes 221 and
-        ' 224 times 512 KB. For example, a count of 4 with 1 and 8 gives 4 * 8 * 524288 = 16 MB. A
-        ' product of bytes 221 and 224 above 255 does not fit a Byte and raises an
-        ' OverflowException.
-        tmp = tmp * (CByte(extcsdComp(221) * extcsdComp(224)) * 524288)
+        ' 224 times 512 KB. For example, a count of 4 with 1 and 8 gives 4 * 8 * 524288 = 16 MB. The
+        ' product of bytes 221 and 224 is taken as a Long, so it may exceed 255.
+        tmp = tmp * (CLng(extcsdComp(221)) * extcsdComp(224) * 524288)
         tmp1 = (extcsd(145) * &H10000 + extcsd(144) * &H100 + extcsd(143))
-        tmp1 = tmp1 * (CByte(extcsd(221) * extcsd(224)) * 524288)
+        tmp1 = tmp1 * (CLng(extcsd(221)) * extcsd(224) * 524288)
         If tmp <> tmp1 Then
             info = info & Lang("General Purpose Partition 1 Size: ", "General Purpose Partition 1 Size: ")
             ReDim Preserve info1(4)
@@ -343,9 +342,9 @@ Partial Public Class FormSetting
         End If
 
         tmp = (extcsdComp(148) * &H10000 + extcsdComp(147) * &H100 + extcsdComp(146))
-        tmp = tmp * (CByte(extcsdComp(221) * extcsdComp(224)) * 524288)
+        tmp = tmp * (CLng(extcsdComp(221)) * extcsdComp(224) * 524288)
         tmp1 = (extcsd(148) * &H10000 + extcsd(147) * &H100 + extcsd(146))
-        tmp1 = tmp1 * (CByte(extcsd(221) * extcsd(224)) * 524288)
+        tmp1 = tmp1 * (CLng(extcsd(221)) * extcsd(224) * 524288)
         If tmp <> tmp1 Then
             info = info & Lang("General Purpose Partition 2 Size: ", "General Purpose Partition 2 Size: ")
             ReDim Preserve info1(4)
@@ -357,9 +356,9 @@ Partial Public Class FormSetting
         End If
 
         tmp = (extcsdComp(151) * &H10000 + extcsdComp(150) * &H100 + extcsdComp(149))
-        tmp = tmp * (CByte(extcsdComp(221) * extcsdComp(224)) * 524288)
+        tmp = tmp * (CLng(extcsdComp(221)) * extcsdComp(224) * 524288)
         tmp1 = (extcsd(151) * &H10000 + extcsd(150) * &H100 + extcsd(149))
-        tmp1 = tmp1 * (CByte(extcsd(221) * extcsd(224)) * 524288)
+        tmp1 = tmp1 * (CLng(extcsd(221)) * extcsd(224) * 524288)
         If tmp <> tmp1 Then
             info = info & Lang("General Purpose Partition 3 Size: ", "General Purpose Partition 3 Size: ")
             ReDim Preserve info1(4)
@@ -371,9 +370,9 @@ Partial Public Class FormSetting
         End If
 
         tmp = (extcsdComp(154) * &H10000 + extcsdComp(153) * &H100 + extcsdComp(152))
-        tmp = tmp * (CByte(extcsdComp(221) * extcsdComp(224)) * 524288)
+        tmp = tmp * (CLng(extcsdComp(221)) * extcsdComp(224) * 524288)
         tmp1 = (extcsd(154) * &H10000 + extcsd(153) * &H100 + extcsd(152))
-        tmp1 = tmp1 * (CByte(extcsd(221) * extcsd(224)) * 524288)
+        tmp1 = tmp1 * (CLng(extcsd(221)) * extcsd(224) * 524288)
         If tmp <> tmp1 Then
             info = info & Lang("General Purpose Partition 4 Size: ", "General Purpose Partition 4 Size: ")
             ReDim Preserve info1(4)
