@@ -197,28 +197,28 @@ Partial Public Class FormSetting
             If (iAppIni.enSetGppSize(0) <> iAppIni_tmp.enSetGppSize(0)) Or (iAppIni.SetGppSize(0) <> iAppIni_tmp.SetGppSize(0)) Or (iAppIni.SetGppAttr(0) <> iAppIni_tmp.SetGppAttr(0)) Or (iAppIni.enSetGppSlc(0) <> iAppIni_tmp.enSetGppSlc(0)) Or (iAppIni.enSetGppRel(0) <> iAppIni_tmp.enSetGppRel(0)) Then GetAppSetting = True : s = s & "      *" Else s = s & "      "
             s = s & "Set GPP1 = " & iAppIni.enSetGppSize(0).ToString & _
                     ", SIZE(MB) = " & ComboBoxGpp1Size.Text & _
-                    ", EXT_ATTR = " & ComboBoxGpp2Attr.Text & _
+                    ", EXT_ATTR = " & ComboBoxGpp1Attr.Text & _
                     ", SLC = " & iAppIni.enSetGppSlc(0).ToString & _
                     ", WR_REL = " & iAppIni.enSetGppRel(0).ToString & vbCrLf
 
             If (iAppIni.enSetGppSize(1) <> iAppIni_tmp.enSetGppSize(1)) Or (iAppIni.SetGppSize(1) <> iAppIni_tmp.SetGppSize(1)) Or (iAppIni.SetGppAttr(1) <> iAppIni_tmp.SetGppAttr(1)) Or (iAppIni.enSetGppSlc(1) <> iAppIni_tmp.enSetGppSlc(1)) Or (iAppIni.enSetGppRel(1) <> iAppIni_tmp.enSetGppRel(1)) Then GetAppSetting = True : s = s & "      *" Else s = s & "      "
             s = s & "Set GPP2 = " & iAppIni.enSetGppSize(1).ToString & _
-                    ", SIZE(MB) = " & ComboBoxGpp1Size.Text & _
+                    ", SIZE(MB) = " & ComboBoxGpp2Size.Text & _
                     ", EXT_ATTR = " & ComboBoxGpp2Attr.Text & _
                     ", SLC = " & iAppIni.enSetGppSlc(1).ToString & _
                     ", WR_REL = " & iAppIni.enSetGppRel(1).ToString & vbCrLf
 
             If (iAppIni.enSetGppSize(2) <> iAppIni_tmp.enSetGppSize(2)) Or (iAppIni.SetGppSize(2) <> iAppIni_tmp.SetGppSize(2)) Or (iAppIni.SetGppAttr(2) <> iAppIni_tmp.SetGppAttr(2)) Or (iAppIni.enSetGppSlc(2) <> iAppIni_tmp.enSetGppSlc(2)) Or (iAppIni.enSetGppRel(2) <> iAppIni_tmp.enSetGppRel(2)) Then GetAppSetting = True : s = s & "      *" Else s = s & "      "
             s = s & "Set GPP3 = " & iAppIni.enSetGppSize(2).ToString & _
-                    ", SIZE(MB) = " & ComboBoxGpp1Size.Text & _
-                    ", EXT_ATTR = " & ComboBoxGpp2Attr.Text & _
+                    ", SIZE(MB) = " & ComboBoxGpp3Size.Text & _
+                    ", EXT_ATTR = " & ComboBoxGpp3Attr.Text & _
                     ", SLC = " & iAppIni.enSetGppSlc(2).ToString & _
                     ", WR_REL = " & iAppIni.enSetGppRel(2).ToString & vbCrLf
 
             If (iAppIni.enSetGppSize(3) <> iAppIni_tmp.enSetGppSize(3)) Or (iAppIni.SetGppSize(3) <> iAppIni_tmp.SetGppSize(3)) Or (iAppIni.SetGppAttr(3) <> iAppIni_tmp.SetGppAttr(3)) Or (iAppIni.enSetGppSlc(3) <> iAppIni_tmp.enSetGppSlc(3)) Or (iAppIni.enSetGppRel(3) <> iAppIni_tmp.enSetGppRel(3)) Then GetAppSetting = True : s = s & "      *" Else s = s & "      "
             s = s & "Set GPP4 = " & iAppIni.enSetGppSize(3).ToString & _
-                    ", SIZE(MB) = " & ComboBoxGpp1Size.Text & _
-                    ", EXT_ATTR = " & ComboBoxGpp2Attr.Text & _
+                    ", SIZE(MB) = " & ComboBoxGpp4Size.Text & _
+                    ", EXT_ATTR = " & ComboBoxGpp4Attr.Text & _
                     ", SLC = " & iAppIni.enSetGppSlc(3).ToString & _
                     ", WR_REL = " & iAppIni.enSetGppRel(3).ToString & vbCrLf
 
@@ -259,7 +259,7 @@ Partial Public Class FormSetting
 
     ''' <summary>
     ''' Fills dgvSmartReport with one row per entry of sSmartAttr. Each row holds the bit range,
-    ''' the name, four bytes of mAppIni.SmartReport in hex, and a description.
+    ''' the name, four bytes of mAppIni.SmartReport in hex (32 for the hash code row), and a description.
     ''' </summary>
     Private Sub DisplaySmartReport()
         ' sSmartAttr, sSmartName and sSmartDef1 are indexed by the same row number i. Adding,
@@ -402,10 +402,11 @@ Partial Public Class FormSetting
         'fill smart values from target
         For i = 0 To UBound(sSmartAttr) - 1 Step 1
             ' Rows are read backwards from the end of SmartReport, four bytes each, at offset
-            ' 512 - (i + 1) * 4. Row 0 reads bytes 508 to 511, row 1 reads 504 to 507, and row
-            ' 28 reads 396 to 399. The loop stops one row short of the last index, so the
+            ' 512 - (i + 1) * 4, except the 32-byte hash code row 22, which shifts later rows by
+            ' 28. Row 0 reads bytes 508 to 511, row 22 reads 392 to 423, and row
+            ' 28 reads 368 to 371. The loop stops one row short of the last index, so the
             ' "Reserved" row is not read here.
-            fHex = HexALL(mAppIni.SmartReport, 512 - (i + 1) * 4, 4)
+            fHex = HexALL(mAppIni.SmartReport, 512 - (i + 1) * 4 - If(i >= 22, 28, 0), If(i = 22, 32, 4))
             dgvSmartReport.Item(0, i).Value = sSmartAttr(i)
             dgvSmartReport.Item(1, i).Value = sSmartName(i)
             dgvSmartReport.Item(2, i).Value = fHex
