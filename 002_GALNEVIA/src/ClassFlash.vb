@@ -705,6 +705,7 @@ GoOn:
     ''' good rule as DisplayLed.
     ''' </summary>
     Private Function StopProgram(ByVal ok As Boolean) As Boolean
+        mBusy = False
         ReportStopProgram(ok)
         clsDll.PowerOff()
         DisplayLed()
@@ -2625,7 +2626,7 @@ Extra:
         Dim dataBufWrite(secSize - 1), dataBufInfo(secSize - 1) As Byte
 
         res = clsDll.SelectCeNor(ceIndex)
-        If isCancel(res) Then Return False
+        If isCancel(res) Then sw.Close() : Return False
 
         secAddr = 0 : secNum = 0 : i = &H10000 '64K文件头
         While (secNum < i)
@@ -2711,7 +2712,7 @@ Extra:
 
         '读 MainBlock
         res = clsDll.SelectCeNor(ceIndex)
-        If isCancel(res) Then Return False
+        If isCancel(res) Then sw.Close() : Return False
 
         secAddr = 0 : secNum = 0 : i = &H10000 '64K文件头
         While (secNum < i)
@@ -2774,7 +2775,7 @@ Extra:
         Dim dataBufRead(secSize - 1), dataBufInfo(secSize - 1) As Byte
 
         res = clsDll.SelectCeNor(ceIndex)
-        If isCancel(res) Then Return False
+        If isCancel(res) Then sw.Close() : Return False
 
         secAddr = 0 : secNum = 0 : i = &H10000 '64K文件头
         While (secNum < i)
