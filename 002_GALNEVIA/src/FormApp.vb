@@ -222,6 +222,7 @@ Partial Public Class FormApp
             ver = clsApp.Opt
             ' Only the first listed device's address is used.
             ver.UsbAddress = mUsbDeviceList(0).USBAddress
+            mOpt.UsbAddress = ver.UsbAddress
             clsApp.Opt = ver
             clsDll.Opt = ver
             clsDll.dg(0)
