@@ -517,7 +517,7 @@ Public Class FormSetting
         If ComboBadBlockMarkValue.Text = "Non-FF" Then
             mAppIni.BadBlockMarkValue = -1
         Else
-            mAppIni.BadBlockMarkValue = ComboBadBlockMarkValue.Text
+            mAppIni.BadBlockMarkValue = ("&H" & ComboBadBlockMarkValue.Text)
         End If
 
         If ComboSwBits.Text = "Disabled" Then
@@ -556,7 +556,7 @@ Public Class FormSetting
         Try
 
             ' At least one step must be ticked before the settings can be saved.
-            If CheckBoxCheckId.Checked = False And CheckBoxCheckId.Checked = False And CheckBoxenErase.Checked = False And CheckBoxenBlank.Checked = False And CheckBoxenProgram.Checked = False And CheckBoxenVerifyBlock.Checked = False And CheckBoxenVerifyAll.Checked = False And CheckBoxenVerifyAfterRead.Checked = False Then
+            If CheckBoxCheckId.Checked = False And CheckBoxenReadConfig.Checked = False And CheckBoxenErase.Checked = False And CheckBoxenBlank.Checked = False And CheckBoxenProgram.Checked = False And CheckBoxenVerifyBlock.Checked = False And CheckBoxenVerifyAll.Checked = False And CheckBoxenVerifyAfterRead.Checked = False Then
                 MsgBox(Lang("设置错误在 [烧录流程] ! 请重新设置...  " & vbCrLf & _
                              "必须选择至少一个操作选项。  ", "Set wrong at [Program Process]. Please set again.  " & vbCrLf & _
                              "Need to choose at least one process option.  "), MsgBoxStyle.Exclamation, "MCU_SSC1650")
