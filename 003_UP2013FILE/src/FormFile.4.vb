@@ -66,7 +66,7 @@ Partial Public Class FormFile
                     dgvOpen.Item(3, e.RowIndex).Value = fn
                     ' Clears the red marking that OpenFile applies to a row whose file was
                     ' missing.
-                    dgvOpen.Item(3, e.RowIndex).Style.BackColor = dgvOpen.BackgroundColor
+                    dgvOpen.Item(3, e.RowIndex).Style.BackColor = dgvOpen.DefaultCellStyle.BackColor
                     GetOpenFileSize()
                 End If
             End If
@@ -527,13 +527,12 @@ Partial Public Class FormFile
 
         If InStr(mOpt.AppName, "Partition", CompareMethod.Text) > 0 Then usepartition = True
 
-        If dgvOpen.Item(0, 0).Value.ToString <> "True" Then MsgBox(Lang("未选择文件！", "Not select file."), vbExclamation Or vbOKOnly, Text) : Return False
-        If dgvOpen.Item(3, 0).Value.ToString = "" Then MsgBox(Lang("未浏览数据文件！ 请浏览选择有效的数据文件...", "Not browsing Data file! Please browse to choose effective Data files."), vbExclamation Or vbOKOnly, Text) : Return False
+        If dgvOpenFile_NandPartition.Item(0, 0).Value.ToString <> "True" Then MsgBox(Lang("未选择文件！", "Not select file."), vbExclamation Or vbOKOnly, Text) : Return False
+        If dgvOpenFile_NandPartition.Item(3, 0).Value.ToString = "" Then MsgBox(Lang("未浏览数据文件！ 请浏览选择有效的数据文件...", "Not browsing Data file! Please browse to choose effective Data files."), vbExclamation Or vbOKOnly, Text) : Return False
 
         If usepartition = True Then
-            If dgvOpen.Item(0, 1).Value.ToString <> "True" Then MsgBox(Lang("未选择分区表文件！", "Not select partition table file."), vbExclamation Or vbOKOnly, Text) : Return False
-            If dgvOpen.Item(3, 1).Value.ToString = "" Then
-                MsgBox("未浏览分区表文件！ 请浏览选择有效的分区表文件...  ", vbExclamation Or vbOKOnly, Text)
+            If dgvOpenFile_NandPartition.Item(0, 1).Value.ToString <> "True" Then MsgBox(Lang("未选择分区表文件！", "Not select partition table file."), vbExclamation Or vbOKOnly, Text) : Return False
+            If dgvOpenFile_NandPartition.Item(3, 1).Value.ToString = "" Then
                 MsgBox(Lang("未浏览分区表文件！ 请浏览选择有效的分区表文件...", "Not browsing Partition Table file! Please browse to choose effective Partition Table files."), vbExclamation Or vbOKOnly, Text)
                 Return False
             End If
@@ -543,8 +542,8 @@ Partial Public Class FormFile
         ' Only row 0 goes through this loop. Row 1 is handled separately below, since its tick was
         ' already checked above.
         For i As Integer = 0 To 0
-            If dgvOpen.Item(0, i).Value.ToString = "True" Then
-                fn = dgvOpen.Item(3, i).Value.ToString
+            If dgvOpenFile_NandPartition.Item(0, i).Value.ToString = "True" Then
+                fn = dgvOpenFile_NandPartition.Item(3, i).Value.ToString
                 If fn <> "" Then
                     If System.IO.File.Exists(fn) = True Then
                         mSelectArea(i) = True
@@ -554,7 +553,7 @@ Partial Public Class FormFile
             End If
         Next
         If usepartition = True Then
-            fn = dgvOpen.Item(3, 1).Value.ToString
+            fn = dgvOpenFile_NandPartition.Item(3, 1).Value.ToString
             ' A path that no longer exists is skipped without a message, and its area stays
             ' deselected.
             If System.IO.File.Exists(fn) = True Then
