@@ -30,9 +30,9 @@ Partial Public Class FormFile
         ' 查询要存映像或工程文件的长度
         FileLen = My.Computer.FileSystem.GetFileInfo(fnSaveFrom).Length
 
-        If TotalNumberOfFreeBytes < FileLen Then        ' 如果可用空间少于要存储文件的长度，则提示
+        If FreeBytesAvailableToCaller < FileLen Then        ' 如果可用空间少于要存储文件的长度，则提示
             Myst = "检测到磁盘分区(" & MyDriver & ")可用空间 " & _
-                   Format(TotalNumberOfFreeBytes / 1024 / 1024, "###,###,##0.00") & " MB  " & vbCrLf
+                   Format(FreeBytesAvailableToCaller / 1024 / 1024, "###,###,##0.00") & " MB  " & vbCrLf
             Myst = Myst & "少于当前器件缓冲区容量 " & _
                    Format(FileLen / 1024 / 1024, "###,###,##0.00") & " MB  " & vbCrLf
             Myst = Myst & "（保存后的镜像或工程文件大小, 可能要比缓冲区容量较小。） " & vbCrLf
