@@ -389,19 +389,19 @@ Partial Public Class FormSetting
             exe_size = extcsd(145) * 65536 + extcsd(144) * 256 + extcsd(143)
             ' The three-byte multiplier is scaled by bytes 221 and 224 and by 512 KB. Example: a
             ' multiplier of 8 with both factors 1 shows 4MB. Sizes under 1 MB show as 0MB.
-            exe_size = exe_size * (extcsd(221) * extcsd(224)) * 256 * 1024 * 2
+            exe_size = exe_size * (CLng(extcsd(221)) * extcsd(224)) * 256 * 1024 * 2
             vinfo &= Lang("General Purpose Partition 1 Size: ", "General Purpose Partition 1 Size: ") & (exe_size \ (1024 * 1024)).ToString & "MB" & vbCrLf
 
             exe_size = extcsd(148) * 65536 + extcsd(147) * 256 + extcsd(146)
-            exe_size = exe_size * (extcsd(221) * extcsd(224)) * 256 * 1024 * 2
+            exe_size = exe_size * (CLng(extcsd(221)) * extcsd(224)) * 256 * 1024 * 2
             vinfo &= Lang("General Purpose Partition 2 Size: ", "General Purpose Partition 2 Size: ") & (exe_size \ (1024 * 1024)).ToString & "MB" & vbCrLf
 
             exe_size = extcsd(151) * 65536 + extcsd(150) * 256 + extcsd(149)
-            exe_size = exe_size * (extcsd(221) * extcsd(224)) * 256 * 1024 * 2
+            exe_size = exe_size * (CLng(extcsd(221)) * extcsd(224)) * 256 * 1024 * 2
             vinfo &= Lang("General Purpose Partition 3 Size: ", "General Purpose Partition 3 Size: ") & (exe_size \ (1024 * 1024)).ToString & "MB" & vbCrLf
 
             exe_size = extcsd(154) * 65536 + extcsd(153) * 256 + extcsd(152)
-            exe_size = exe_size * (extcsd(221) * extcsd(224)) * 256 * 1024 * 2
+            exe_size = exe_size * (CLng(extcsd(221)) * extcsd(224)) * 256 * 1024 * 2
             vinfo &= Lang("General Purpose Partition 4 Size: ", "General Purpose Partition 4 Size: ") & (exe_size \ (1024 * 1024)).ToString & "MB" & vbCrLf
 
             vinfo &= "Set Write Reliability in User Data Area: "
