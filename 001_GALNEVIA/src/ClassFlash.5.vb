@@ -266,6 +266,7 @@ Partial Class ClassFlash
             ' only after the following power cycle. A socket dropped at WR_REL_PARAM skips this
             ' write.
             res = clsDll.emmcWriteExtCsd(155, 1)
+            If isCancel(res) Then Return False
         Next
 
         'EXT_CSD[155] = 0x01
