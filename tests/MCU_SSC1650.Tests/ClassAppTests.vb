@@ -52,9 +52,15 @@ Public Class ClassAppTests
 
     <Fact>
     Public Sub CheckIdFindsTheChip()
-        Dim rep = Run(NewApp(), "CheckId")
+        Dim app = NewApp()
+        Dim rep = Run(app, "CheckId")
         Assert.True(Passed(rep), rep)
         Assert.Contains("检查器件完成", rep)
+        ' Cancel after the job has ended leaves its result alone.
+        app.Cancel = True
+        SyncLock mReps
+            Assert.DoesNotContain(mReps, Function(r) r.Contains("用户取消"))
+        End SyncLock
     End Sub
 
     <Fact>

@@ -28,12 +28,20 @@ Public Class FormSettingTests
                 IO.File.Delete(mIni)
                 Dim app = NewApp()
                 Dim frm = Dialog(app)
-                frm.CheckBoxCheckId.Checked = False
+                ' Reading the EUI-64 alone is a step of its own.
+                For Each c In {frm.CheckBoxCheckId, frm.CheckBoxenErase, frm.CheckBoxenBlank, frm.CheckBoxenProgram, frm.CheckBoxenVerifyBlock, frm.CheckBoxenVerifyAll, frm.CheckBoxenVerifyAfterRead}
+                    c.Checked = False
+                Next
+                frm.CheckBoxenReadConfig.Checked = True
+                Dim tm = AnswerBoxes()
                 frm.ButtonOk.PerformClick()
+                tm.Stop()
                 Assert.True(frm.Ok)
                 Dim ini As ModuleApp.AppIniStructure
                 Assert.True(ReadAppIni(ini, app.Dev, app.Opt, mIni))
                 Assert.False(ini.CheckId)
+                Assert.True(ini.enReadConfig)
+                IO.File.Delete(mIni)
             End Sub)
     End Sub
 

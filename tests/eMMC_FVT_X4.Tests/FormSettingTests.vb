@@ -99,6 +99,25 @@ Public Class FormSettingTests
     End Sub
 
     <Fact>
+    Public Sub ASlipInTheEndAddressLeavesTheLinkedBoxesWorking()
+        Sta(Sub()
+                Dim frm = Dialog(NewApp())
+                Dim expected As String = "", shown As String = ""
+                ShowAndDo(frm, Sub()
+                                   Try
+                                       frm.ComboBoxUserEndAddress.Text = "3G"
+                                   Catch ex As InvalidCastException
+                                   End Try
+                                   frm.ComboBoxSelectUserSize.Text = "2"
+                                   expected = Hex(CLng("&H" & frm.ComboBoxUserStartAddress.Text) + &H1FFFFF)
+                                   shown = frm.ComboBoxUserEndAddress.Text
+                                   frm.ButtonCancel.PerformClick()
+                               End Sub)
+                Assert.Equal(expected, shown)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DefaultSavesTheDefaultsAndCancelSavesNothing()
         Sta(Sub()
                 Dim app = NewApp()
