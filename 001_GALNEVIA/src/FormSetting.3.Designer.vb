@@ -1,4 +1,0 @@
-Partial Class FormSetting
-    Inherits System.Windows.Forms.Form
-
-End Class
