@@ -72,7 +72,7 @@ Module Program
         Next
     End Sub
 
-    ''' <summary>001's ClassApp as the main program sets it up: device, options and its ini.</summary>
+    ''' <summary>eMMC_FVT_X4's ClassApp as the main program sets it up: device, options and its ini.</summary>
     Private Function NewApp() As GALNEVIA.ClassApp
         Dim app As New GALNEVIA.ClassApp
         AddHandler app.ReportApp, AddressOf Print
@@ -83,7 +83,7 @@ Module Program
         Return app
     End Function
 
-    ''' <summary>Runs one job of 001 and prints its reports until it ends.</summary>
+    ''' <summary>Runs one job of eMMC_FVT_X4 and prints its reports until it ends.</summary>
     Private Sub RunJob(ByVal app As GALNEVIA.ClassApp, ByVal oper As String)
         mDone = False
         app.FlashDoWork(oper)
@@ -103,7 +103,7 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' Shows 001's settings dialog as the main program does; a job the dialog asks for runs through
+    ''' Shows eMMC_FVT_X4's settings dialog as the main program does; a job the dialog asks for runs through
     ''' ClassApp, and when it reports ShowAppSetting the same dialog is shown again.
     ''' </summary>
     Private Sub ShowSetting()

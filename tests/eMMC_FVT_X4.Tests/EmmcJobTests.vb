@@ -4,7 +4,7 @@ Imports GALNEVIA
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' 001's jobs as the main program runs them: files opened into the buffers with 003's dialog,
+''' eMMC_FVT_X4's jobs as the main program runs them: files opened into the buffers with UP2013FILE's dialog,
 ''' then each job through ClassApp on the four simulated eMMC sockets.
 ''' </summary>
 Public Class EmmcJobTests
@@ -52,7 +52,7 @@ Public Class EmmcJobTests
         Return img
     End Function
 
-    ''' <summary>Shows 003's dialog for oper as the main program does, fills it in and clicks Ok.</summary>
+    ''' <summary>Shows UP2013FILE's dialog for oper as the main program does, fills it in and clicks Ok.</summary>
     Private Sub InFileDialog(ByVal oper As String, ByVal fill As Action(Of UP2013FILE.FormFile))
         Sta(Sub()
                 Dim dll As New UP2013DLL.ClassDll

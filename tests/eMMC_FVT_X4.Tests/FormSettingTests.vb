@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports GALNEVIA
 
 ''' <summary>
-''' 001's settings dialog as the main program shows it (AppId, Opt, Dev, ShowType, ShowDialog),
+''' eMMC_FVT_X4's settings dialog as the main program shows it (AppId, Opt, Dev, ShowType, ShowDialog),
 ''' with the jobs it asks for run through ClassApp and the dialog shown again afterwards.
 ''' </summary>
 Public Class FormSettingTests
