@@ -617,9 +617,6 @@ Partial Friend Class ClassFlash
     Private Function eMmcFastBlank(ByVal buf() As Byte, ByVal addrStart As Long, ByVal addrEnd As Long, ByVal blockSize As Integer, ByVal pageSize As Integer, ByVal area As Integer) As gRes
         Dim res As gRes
         Dim read As Long
-        Dim f1 As Long = addrStart
-        Dim f2 As Long = addrEnd
-        Dim f3 As Long = blockSize
         For read = addrStart To addrEnd Step blockSize
             If read + blockSize > addrEnd Then blockSize = addrEnd - read + 1
             ' ReportErrorMd reports failing sockets at this address. The check then stops on a
@@ -641,14 +638,12 @@ Partial Friend Class ClassFlash
         Dim res As gRes
         Dim read As Long
         Dim blockIndex As Integer
-        Dim f1 As Long = addrStart
-        Dim f2 As Long = addrEnd
-        Dim f3 As Long = blockSize
+        Dim fullBlockSize As Long = blockSize
         For read = addrStart To addrEnd Step blockSize
             If read + blockSize > addrEnd Then blockSize = addrEnd - read + 1
             ' blockIndex is exact only when read is a multiple of the full block size: read
             ' &H4000 with block size &H1000 gives block 4.
-            blockIndex = read \ f3
+            blockIndex = read \ fullBlockSize
             res = clsDll.eMmcFastVerifyBlock(buf, blockIndex, 1, blockSize, pageSize, Me.Md, Rmd)
             If isCancel(res) Then Return res
             ReportErrorMd(Lang("查空失败在 " & mAreaName(area) & ", 地址: ", "Blank check failure at " & mAreaName(area) & ", address ") & Hex(read) & "h.")
