@@ -9,9 +9,9 @@ Partial Friend Class ClassFlash
     'eMMC Operations
     ' Area disk
 
-#Region "EMMC 鍑芥暟"
+#Region "EMMC 函数"
 
-#Region "eMMC Verify 鍑芥暟"
+#Region "eMMC Verify 函数"
     ''' <summary>
     ''' Verifies one area against BUFFERn.BUF. The parsed file only supplies part boundaries and
     ''' codes. Returns False on cancel, verify error or decode error.
