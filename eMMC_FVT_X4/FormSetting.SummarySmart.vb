@@ -259,7 +259,8 @@ Partial Public Class FormSetting
 
     ''' <summary>
     ''' Fills dgvSmartReport with one row per entry of sSmartAttr. Each row holds the bit range,
-    ''' the name, four bytes of mAppIni.SmartReport in hex (32 for the hash code row), and a description.
+    ''' the name, four bytes of mAppIni.SmartReport in hex (32 for the hash code row), and a
+    ''' description.
     ''' </summary>
     Private Sub DisplaySmartReport()
         ' sSmartAttr, sSmartName and sSmartDef1 are indexed by the same row number i. Adding,
@@ -403,9 +404,9 @@ Partial Public Class FormSetting
         For i = 0 To UBound(sSmartAttr) - 1 Step 1
             ' Rows are read backwards from the end of SmartReport, four bytes each, at offset
             ' 512 - (i + 1) * 4, except the 32-byte hash code row 22, which shifts later rows by
-            ' 28. Row 0 reads bytes 508 to 511, row 22 reads 392 to 423, and row
-            ' 28 reads 368 to 371. The loop stops one row short of the last index, so the
-            ' "Reserved" row is not read here.
+            ' 28. Row 0 reads bytes 508 to 511, row 22 reads 392 to 423, and row 28 reads 368 to
+            ' 371. The loop stops one row short of the last index, so the "Reserved" row is not
+            ' read here.
             fHex = HexALL(mAppIni.SmartReport, 512 - (i + 1) * 4 - If(i >= 22, 28, 0), If(i = 22, 32, 4))
             dgvSmartReport.Item(0, i).Value = sSmartAttr(i)
             dgvSmartReport.Item(1, i).Value = sSmartName(i)
