@@ -130,6 +130,18 @@ Partial Public Class FormFile
             Next
         End With
 
+        ' Row 0 takes the data file and row 1 the partition table.
+        With dgvOpenFile_NandPartition
+            .Rows.Clear()
+            .Rows.Add(2)
+            For i = 0 To 1
+                .Item(4, i).Value = Lang("浏览...", "Browse")
+                .Item(0, i).Value = False
+                .Item(2, i).Value = ""
+                .Item(3, i).Value = ""
+            Next
+        End With
+
         '-----初始化各控件的值
         TextBoxSaveImgDevice.Text = mDev.Device
         TextBoxSaveProjectDevice.Text = mDev.Device
