@@ -335,65 +335,65 @@ Partial Friend Class ClassFlash
     ''' </summary>
     Public Sub AutoProgram(ByVal mass As Boolean)
 
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Boolean
         Dim k As Integer
 
         mMassMode = mass
 
-        i = StartProgram()
-        If i Then
+        ok = StartProgram()
+        If ok Then
             If mass Then
                 ResAll(gRes.gBusy)
                 mRep.Oper = "SendAutoStart"
                 Report()
             End If
 
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
-            If i Then
+            If ok Then
                 j = Me.mAppIni.enSetBootSize Or Me.mAppIni.enSetRPMBSize
                 If j Then
-                    i = SetBootRpmbSize(True)
+                    ok = SetBootRpmbSize(True)
                 End If
             End If
 
-            If i Then
-                i = SetPartition_ALL()
+            If ok Then
+                ok = SetPartition_ALL()
             End If
 
             ' Index 1 is used for the EXT_CSD register (see ParImgPrj(1) below), so it is written
             ' after the data areas rather than in this loop.
             For k = 0 To 8
-                If Not i Then
+                If Not ok Then
                     Exit For
                 End If
                 If k = 1 Then
                     Continue For 'Not support Area1
                 End If
 
-                i = AutoProgramArea(k)
+                ok = AutoProgramArea(k)
             Next
 
-            If i And Me.mAppIni.enProgram Then
+            If ok And Me.mAppIni.enProgram Then
                 If Me.mArea.ParImgPrj(1) > 0 Then
-                    i = WriteEmmcExtcsd_ImgPrj()
-                    If i And Me.mAppIni.enVerify Then
-                        i = VerifyEmmcExtcsd_ImgPrj()
+                    ok = WriteEmmcExtcsd_ImgPrj()
+                    If ok And Me.mAppIni.enVerify Then
+                        ok = VerifyEmmcExtcsd_ImgPrj()
                     End If
                 Else
-                    i = WriteEmmcExtcsd()
-                    If i And Me.mAppIni.enVerify Then
-                        i = VerifyEmmcExtcsd()
+                    ok = WriteEmmcExtcsd()
+                    If ok And Me.mAppIni.enVerify Then
+                        ok = VerifyEmmcExtcsd()
                     End If
                 End If
             End If
         End If
 
-        StopProgram(i)
+        StopProgram(ok)
 
         ' In mass mode the next cycle is announced only after the chips have been removed. After a
         ' cancel or communication error, the result is only recorded, and only if some socket had
@@ -407,7 +407,7 @@ Partial Friend Class ClassFlash
                     Report()
                 End If
             Else
-                i = CheckUnTouch()
+                ok = CheckUnTouch()
                 If (Not Me.mCancel) And (Not Me.mCommError) Then
                     mRep.Oper = "SendAutoClear"
                     Report()
@@ -428,178 +428,178 @@ Partial Friend Class ClassFlash
     ''' An area that is not selected returns True, so the caller's sequence carries on.
     ''' </summary>
     Private Function AutoProgramArea(ByVal area As Integer) As Boolean
-        Dim i As Boolean
+        Dim ok As Boolean
 
         If Not mArea.SelectArea(area) Then
             Return True
         End If
 
-        i = True
+        ok = True
 
-        If i And Me.mAppIni.enErase Then
-            i = EraseEmmcArea(area)
-            If i And Me.mAppIni.enBlankAfterErase Then
-                i = BlankEmmcArea(area)
+        If ok And Me.mAppIni.enErase Then
+            ok = EraseEmmcArea(area)
+            If ok And Me.mAppIni.enBlankAfterErase Then
+                ok = BlankEmmcArea(area)
             End If
         End If
 
-        If i And Me.mAppIni.enProgram Then
+        If ok And Me.mAppIni.enProgram Then
             If mArea.ParImgPrj(area) > 0 Then
-                i = WriteEmmcArea_ImgPrj(area)
+                ok = WriteEmmcArea_ImgPrj(area)
             ElseIf Me.mArea.ParFileName <> "" Then
                 ' Area 0 with a par file uses the combined write-and-verify call. The separate
                 ' verify below still runs when enVerify is set.
                 If area = 0 Then
-                    i = WriteVerifyEmmcArea_BufByPar(area)
+                    ok = WriteVerifyEmmcArea_BufByPar(area)
                 Else
-                    i = WriteEmmcArea_BufByPar(area)
+                    ok = WriteEmmcArea_BufByPar(area)
                 End If
             Else
-                i = WriteEmmcArea_Buf(area)
+                ok = WriteEmmcArea_Buf(area)
             End If
         End If
 
-        If i And Me.mAppIni.enVerify Then
+        If ok And Me.mAppIni.enVerify Then
             If mArea.ParImgPrj(area) > 0 Then
-                i = VerifyEmmcArea_ImgPrj(area)
+                ok = VerifyEmmcArea_ImgPrj(area)
             ElseIf Me.mArea.ParFileName <> "" Then
-                i = VerifyEmmcArea_BufByPar(area)
+                ok = VerifyEmmcArea_BufByPar(area)
             Else
-                i = VerifyEmmcArea_Buf(area)
+                ok = VerifyEmmcArea_Buf(area)
             End If
         End If
 
-        Return i
+        Return ok
     End Function
 
     Public Sub ReadFlash()
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Integer
 
         ' 14 masks sockets 1 to 3, so the read works on socket 0 only. ReadExtcsdBySetting and
         ' CompareExtcsdBySetting do the same.
         Me.MdNc = 14
 
-        i = StartProgram()
-        If i Then
+        ok = StartProgram()
+        If ok Then
             Me.mAppIni.enParseDataAfterRead = True
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
-            If i Then
-                If i Then
-                    i = ClearAllBuffer_BeforeRead()
+            If ok Then
+                If ok Then
+                    ok = ClearAllBuffer_BeforeRead()
                 End If
-                If i Then
-                    i = StartWriteParFile_BeforeRead()
-                End If
-
-                If i Then
-                    i = ReadEmmcExtcsd()
+                If ok Then
+                    ok = StartWriteParFile_BeforeRead()
                 End If
 
-                If i Then
-                    i = VerifyEmmcExtcsd_AfterRead()
+                If ok Then
+                    ok = ReadEmmcExtcsd()
                 End If
 
-                If i Then
-                    i = ReadEmmcArea(0)
+                If ok Then
+                    ok = VerifyEmmcExtcsd_AfterRead()
                 End If
 
-                If i Then
-                    i = VerifyEmmcArea_AfterRead(0)
+                If ok Then
+                    ok = ReadEmmcArea(0)
+                End If
+
+                If ok Then
+                    ok = VerifyEmmcArea_AfterRead(0)
                 End If
 
                 For j = 2 To 8
-                    If i Then
-                        i = ReadEmmcArea(j)
+                    If ok Then
+                        ok = ReadEmmcArea(j)
                     End If
-                    If i Then
-                        i = VerifyEmmcArea_AfterRead(j)
+                    If ok Then
+                        ok = VerifyEmmcArea_AfterRead(j)
                     End If
                 Next
-                ' Checked outside the chain of i, so the par file is finished even when a read or
+                ' Checked outside the chain of ok, so the par file is finished even when a read or
                 ' verify step failed.
                 If Me.mEndWriteParFile Then
                     EndWriteParFile_AfterRead()
                 End If
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub BlankFlash()
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Integer
 
-        i = StartProgram()
-        If i Then
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+        ok = StartProgram()
+        If ok Then
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
-            If i Then
-                If i Then
-                    i = BlankEmmcArea(0)
+            If ok Then
+                If ok Then
+                    ok = BlankEmmcArea(0)
                 End If
 
                 ' Area 1 is skipped. Blank, erase and read handle only areas 0 and 2 to 8.
                 For j = 2 To 8
-                    If i Then
-                        i = BlankEmmcArea(j)
+                    If ok Then
+                        ok = BlankEmmcArea(j)
                     End If
                 Next
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub EraseFlash()
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Integer
 
-        i = StartProgram()
-        If i Then
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+        ok = StartProgram()
+        If ok Then
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
-            If i Then
+            If ok Then
 
-                If i Then
-                    i = EraseEmmcArea(0)
+                If ok Then
+                    ok = EraseEmmcArea(0)
                 End If
 
                 For j = 2 To 8
-                    If i Then
-                        i = EraseEmmcArea(j)
+                    If ok Then
+                        ok = EraseEmmcArea(j)
                     End If
                 Next
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub ProgramFlash()
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Integer
 
-        i = StartProgram()
-        If i Then
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+        ok = StartProgram()
+        If ok Then
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
             For j = 0 To 8
-                If Not i Then
+                If Not ok Then
                     Exit For
                 End If
                 If j = 1 Then
@@ -609,54 +609,54 @@ Partial Friend Class ClassFlash
                 ' Unlike AutoProgram, areas are written here without checking enProgram, and erase
                 ' never runs. EXT_CSD is written after all areas but is not verified.
                 If mArea.ParImgPrj(j) > 0 Then
-                    i = WriteEmmcArea_ImgPrj(j)
+                    ok = WriteEmmcArea_ImgPrj(j)
                 ElseIf Me.mArea.ParFileName <> "" Then
-                    i = WriteEmmcArea_BufByPar(j)
+                    ok = WriteEmmcArea_BufByPar(j)
                 Else
-                    i = WriteEmmcArea_Buf(j)
+                    ok = WriteEmmcArea_Buf(j)
                 End If
 
-                If i And Me.mAppIni.enVerify Then
+                If ok And Me.mAppIni.enVerify Then
                     If mArea.ParImgPrj(j) > 0 Then
-                        i = VerifyEmmcArea_ImgPrj(j)
+                        ok = VerifyEmmcArea_ImgPrj(j)
                     ElseIf Me.mArea.ParFileName <> "" Then
-                        i = VerifyEmmcArea_BufByPar(j)
+                        ok = VerifyEmmcArea_BufByPar(j)
                     Else
-                        i = VerifyEmmcArea_Buf(j)
+                        ok = VerifyEmmcArea_Buf(j)
                     End If
                 End If
             Next
 
-            If i Then
+            If ok Then
                 If Me.mArea.ParImgPrj(1) > 0 Then
-                    i = WriteEmmcExtcsd_ImgPrj()
+                    ok = WriteEmmcExtcsd_ImgPrj()
                 Else
-                    i = WriteEmmcExtcsd()
+                    ok = WriteEmmcExtcsd()
                 End If
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub VerifyFlash(ByVal checkadaptersum As Boolean)
-        Dim i As Boolean
+        Dim ok As Boolean
         Dim j As Integer
 
         mCheckAdapterSum = checkadaptersum
 
-        i = StartProgram()
+        ok = StartProgram()
 
         If Me.mCheckAdapterSum Then
 
-        ElseIf i Then
-            i = CheckDevice(Me.mAppIni.CheckId)
-            If i Then
-                i = CalcAreaInfo()
+        ElseIf ok Then
+            ok = CheckDevice(Me.mAppIni.CheckId)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
 
             For j = 0 To 8
-                If Not i Then
+                If Not ok Then
                     Exit For
                 End If
                 If j = 1 Then
@@ -664,69 +664,69 @@ Partial Friend Class ClassFlash
                 End If
 
                 If mArea.ParImgPrj(j) > 0 Then
-                    i = VerifyEmmcArea_ImgPrj(j)
+                    ok = VerifyEmmcArea_ImgPrj(j)
                 ElseIf Me.mArea.ParFileName <> "" Then
-                    i = VerifyEmmcArea_BufByPar(j)
+                    ok = VerifyEmmcArea_BufByPar(j)
                 Else
-                    i = VerifyEmmcArea_Buf(j)
+                    ok = VerifyEmmcArea_Buf(j)
                 End If
             Next
-            If i Then
+            If ok Then
                 If Me.mArea.ParImgPrj(1) > 0 Then
-                    i = VerifyEmmcExtcsd_ImgPrj()
+                    ok = VerifyEmmcExtcsd_ImgPrj()
                 Else
-                    i = VerifyEmmcExtcsd()
+                    ok = VerifyEmmcExtcsd()
                 End If
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub CheckId()
-        Dim i As Boolean
+        Dim ok As Boolean
 
-        i = StartProgram()
-        If i Then
-            i = CheckDevice(True)
+        ok = StartProgram()
+        If ok Then
+            ok = CheckDevice(True)
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub ReadFlashExtcsd()
-        Dim i As Boolean
+        Dim ok As Boolean
 
-        i = StartProgram()
-        If i Then
-            i = CheckDevice(False)
-            If i Then
-                i = ReadEmmcExtcsd()
+        ok = StartProgram()
+        If ok Then
+            ok = CheckDevice(False)
+            If ok Then
+                ok = ReadEmmcExtcsd()
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
 
     End Sub
 
     Public Sub ReadExtcsdBySetting()
-        Dim i As Boolean
+        Dim ok As Boolean
 
 
         Me.MdNc = 14
 
-        i = StartProgram()
-        If i Then
+        ok = StartProgram()
+        If ok Then
             Me.mRep.Res = gRes.gReady
-            i = CheckDevice(False)
-            If i Then
-                i = CalcAreaInfo()
+            ok = CheckDevice(False)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
-            If i Then
-                i = ReadEmmcExtcsdBySetting(True)
+            If ok Then
+                ok = ReadEmmcExtcsdBySetting(True)
             End If
         End If
-        StopProgram(i)
-        If i Then
+        StopProgram(ok)
+        If ok Then
             mRep.Oper = "ShowAppSetting"
             Report()
         End If
@@ -735,19 +735,19 @@ Partial Friend Class ClassFlash
     End Sub
 
     Public Sub CompareExtcsdBySetting()
-        Dim i As Boolean
+        Dim ok As Boolean
 
         Me.MdNc = 14
 
-        i = StartProgram()
-        If i Then
+        ok = StartProgram()
+        If ok Then
             Me.mRep.Res = gRes.gReady
-            i = CheckDevice(False)
-            If i Then
-                i = CalcAreaInfo()
+            ok = CheckDevice(False)
+            If ok Then
+                ok = CalcAreaInfo()
             End If
-            If i Then
-                i = CompareEmmcExtcsdBySetting(True)
+            If ok Then
+                ok = CompareEmmcExtcsdBySetting(True)
             Else
                 ' A failed device check or area calculation wipes the 512-byte comparison copy and
                 ' saves it, so the ini file keeps no register image from an earlier chip.
@@ -755,8 +755,8 @@ Partial Friend Class ClassFlash
                 SaveAppIni(Me.mAppIni, Me.mAppIniFileName)
             End If
         End If
-        StopProgram(i)
-        If i Then
+        StopProgram(ok)
+        If ok Then
             mRep.Oper = "ShowAppSetting"
             Report()
         End If
@@ -764,19 +764,19 @@ Partial Friend Class ClassFlash
     End Sub
 
     Public Sub SetBootRpmbSizeBySetting()
-        Dim i As Boolean
+        Dim ok As Boolean
 
 
-        i = StartProgram()
-        If i Then
+        ok = StartProgram()
+        If ok Then
             Me.mRep.Res = gRes.gReady
-            i = CheckDevice(False)
+            ok = CheckDevice(False)
 
-            If i Then
-                i = SetBootRpmbSize(True)
+            If ok Then
+                ok = SetBootRpmbSize(True)
             End If
         End If
-        StopProgram(i)
+        StopProgram(ok)
         mRep.Oper = "ShowAppSetting"
         Report()
 
