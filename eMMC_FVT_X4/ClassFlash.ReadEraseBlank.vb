@@ -306,7 +306,7 @@ Partial Friend Class ClassFlash
         '选择分区
         res = clsDll.emmcSelectArea((mExtCSD(0, 179) And &B1111000) Or u)
         If isCancel(res) Then Return False
-        Dim red As Long
+        Dim read As Long
         ' OpenOrCreate does not truncate, so if the buffer file was longer before, its bytes
         ' past the newly written range remain.
         Dim fs As New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
@@ -317,9 +317,9 @@ Partial Friend Class ClassFlash
             ' address_end is inclusive. With start 0, end &H27FF and blockLen &H1000, the
             ' blocks are &H1000, &H1000 and a trimmed &H800 at &H2000. The Step value is fixed
             ' when the loop starts, so trimming only affects the last block.
-            For red = address_start To address_end Step blockLen
-                If red + blockLen > address_end Then blockLen = address_end - red + 1
-                res = clsDll.ReadEmmc(fs, red, red, blockLen, pageSize, 1, pageCount)
+            For read = address_start To address_end Step blockLen
+                If read + blockLen > address_end Then blockLen = address_end - read + 1
+                res = clsDll.ReadEmmc(fs, read, read, blockLen, pageSize, 1, pageCount)
                 ' Any value above 1 is cut back to 1 before pageCount reaches EncodePart.
                 If pageCount > 1 Then
                     pageCount = 1
@@ -330,16 +330,16 @@ Partial Friend Class ClassFlash
                 End If
                 If res <> gRes.PASS Then
                     fs.Close()
-                    ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", 地址: ", "Read failure at " & mAreaName(area) & ", address ") & Hex(red) & "h.")
+                    ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", 地址: ", "Read failure at " & mAreaName(area) & ", address ") & Hex(read) & "h.")
                     Return False
                 End If
                 If mAppIni.enParseDataAfterRead Then '存储的数据为“解析后的数据”才解析
                     'Encode
                     clsImg.CheckSum = checksum
-                    ' Length is set only to derive EndAddress: red &H1000 with length &H200
+                    ' Length is set only to derive EndAddress: read &H1000 with length &H200
                     ' gives &H11FF. It is then zeroed, so the length EncodePart leaves moves
                     ' ImgAddress on to the next part.
-                    clsImg.StartAddress = red
+                    clsImg.StartAddress = read
                     clsImg.Length = blockLen
                     clsImg.EndAddress = clsImg.StartAddress + clsImg.Length - 1
                     clsImg.Length = 0
@@ -348,9 +348,9 @@ Partial Friend Class ClassFlash
                 End If
                 ' Progress is taken at the start of each block, so the last report stays under
                 ' 100. With area_len &H3000, the block at &H2000 reports 66.7.
-                mRep.Prog = CSng(((red - address_start) * 100) / area_len)
+                mRep.Prog = CSng(((read - address_start) * 100) / area_len)
                 Report()
-            Next red
+            Next read
             fs.Close()
             UpdateBufferIni(area, address_start, address_end, False)
             ReportSuccess(Lang("读取成功", "Read success"), Lang("读取成功在 " & mAreaName(area) & " ", "Read success at" & mAreaName(area) & "."))
@@ -392,7 +392,7 @@ Partial Friend Class ClassFlash
         '选择分区
         res = clsDll.emmcSelectArea((mExtCSD(0, 179) And &B1111000) Or u, Me.Md)
         If isCancel(res) Then Return False
-        Dim red As Long
+        Dim read As Long
         Dim fs As New FileStream(mOpt.BufferPath & "\buffer" & area.ToString & ".buf", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
         Try
             Dim pageSize As Integer = mDev.SizeNandPage(0)
@@ -410,14 +410,14 @@ Partial Friend Class ClassFlash
             Dim IsTag2 As Boolean
             Dim IsGo As Boolean
             Dim i As Integer
-            For red = address_start To address_end Step blockLen
-                If red + blockLen > address_end Then blockLen = address_end - red + 1
+            For read = address_start To address_end Step blockLen
+                If read + blockLen > address_end Then blockLen = address_end - read + 1
                 If isVBGA = True Then
                     '读出部分数据到缓存文件
-                    res = clsDll.ReadEmmc(fs, red, red, blockLen, pageSize, 1, pageCount)
+                    res = clsDll.ReadEmmc(fs, read, read, blockLen, pageSize, 1, pageCount)
                 Else
                     '读出部分数据到缓冲
-                    res = clsDll.ReadNand(buf, red, blockLen, pageSize, 1)
+                    res = clsDll.ReadNand(buf, read, blockLen, pageSize, 1)
                     IsTag1 = False : IsTag2 = False : IsGo = False
                     '解析部分数据
                     For i = 0 To blockLen - 1
@@ -435,7 +435,7 @@ Partial Friend Class ClassFlash
                         pageCount = &HFF
                     End If
                     If res = gRes.PASS Then
-                        fs.Seek(red, SeekOrigin.Begin)
+                        fs.Seek(read, SeekOrigin.Begin)
                         fs.Write(buf, 0, blockLen)
                     End If
                 End If
@@ -445,22 +445,22 @@ Partial Friend Class ClassFlash
                 End If
                 If res <> gRes.PASS Then
                     fs.Close()
-                    ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", 地址: ", "Read failure at " & mAreaName(area) & ", address ") & Hex(red) & "h.")
+                    ReportError(Lang("读取失败", "Read failure"), Lang("读取失败在 " & mAreaName(area) & ", 地址: ", "Read failure at " & mAreaName(area) & ", address ") & Hex(read) & "h.")
                     Return False
                 End If
                 If mAppIni.enParseDataAfterRead Then '存储的数据为“解析后的数据”才解析
                     'Encode
                     clsImg.CheckSum = checksum
-                    clsImg.StartAddress = red
+                    clsImg.StartAddress = read
                     clsImg.Length = blockLen
                     clsImg.EndAddress = clsImg.StartAddress + clsImg.Length - 1
                     clsImg.Length = 0
                     clsImg.EncodePart(224 + area, pageCount)
                     clsImg.ImgAddress += clsImg.Length
                 End If
-                mRep.Prog = CSng(((red - address_start) * 100) / area_len)
+                mRep.Prog = CSng(((read - address_start) * 100) / area_len)
                 Report()
-            Next red
+            Next read
             fs.Close()
             UpdateBufferIni(area, address_start, address_end, False)
             ReportSuccess(Lang("读取成功", "Read success"), Lang("读取成功在 " & mAreaName(area) & " ", "Read success at" & mAreaName(area) & "."))
