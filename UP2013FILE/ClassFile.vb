@@ -570,7 +570,7 @@ Friend Class ClassFile
                 Report()
                 fr.Close()
                 fr = Nothing
-                Return True
+                Continue For
             End If
             mRep.Oper = "Nornal"
             mRep.Res = UP2013Module.ModuleDLL.gRes.Busy
@@ -1441,6 +1441,10 @@ Friend Class ClassFile
                         Else
                             blocketSize = 1 * 1024 * 1024
                         End If
+                        ReDim fillBuffer(blocketSize - 1)
+                        For i As Integer = 0 To blocketSize - 1
+                            fillBuffer(i) = &HFF
+                        Next
                         For addr = filesize To buffersize - 1 Step blocketSize
                             If addr + blocketSize >= buffersize Then blocketSize = CInt(buffersize - addr)
                             Dim checkSum As Long = clsImg.CalcCheckSum(fillBuffer, blockType)
@@ -1994,7 +1998,7 @@ Friend Class ClassFile
                 Next
                 'fill area
                 If filesize < larger Then
-                    If UCase(mDev.types) = "NAND" Then
+                    If UCase(mDev.types) = "NAND" Or UCase(mDev.types) = "EMMC" Then
                         blocketSize = mDev.SizeNandBlock(0)
                     Else
                         blocketSize = 1024 * 1024

@@ -204,6 +204,49 @@ Public Class FormFileTests
     End Sub
 
     <Fact>
+    Public Sub Md5SkipsABufferOverTheLimitAndGoesOnToTheNext()
+        Sta(Sub()
+                OpenFiles(UserAndExtcsd(TempDir()))
+                Dim frm = Host("SaveFile", "MD5")
+                Dim opt = frm.Opt
+                opt.NoneChecksumBigBuffer = 1024
+                frm.Opt = opt
+                Finish(Sub() frm.CalcCheckSum(True))
+                WaitFor(Function() frm.Opt.ChecksumValue(1) IsNot Nothing, 10)
+                Dim md5 = BitConverter.ToString(Security.Cryptography.MD5.Create().ComputeHash(Buffer(1))).Replace("-", "")
+                Assert.EndsWith(":" & md5, frm.Opt.ChecksumValue(1))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PartitionPageFillsAnEmmcBufferPastTheDataFile()
+        Sta(Sub()
+                Dim dir = TempDir()
+                Dim data = IO.Path.Combine(dir, "data.bin"), table = IO.Path.Combine(dir, "part.bin")
+                IO.File.WriteAllBytes(data, RandomBytes(100 * 1024, 4))
+                IO.File.WriteAllBytes(table, RandomBytes(512, 5))
+                IO.File.Delete(mBuf & "\buffer0.buf")
+                Dim tm = AnswerBoxes()
+                Dim frm = Host("")
+                Dim opt = frm.Opt
+                opt.AppName = "eMMC_Partition"
+                frm.Opt = opt
+                frm.TabControl1.SelectedTab = frm.TabPageOpenFile_NandPartition
+                For Each row In {0, 1}
+                    frm.dgvOpenFile_NandPartition.Item(0, row).Value = True
+                    frm.dgvOpenFile_NandPartition.Item(3, row).Value = If(row = 0, data, table)
+                Next
+                Dim ok = Finish(Sub() frm.ButtonOk.PerformClick())
+                tm.Stop()
+                Assert.True(ok)
+                Dim b = Buffer(0)
+                Assert.Equal(4194304, b.Length)
+                Assert.Equal(IO.File.ReadAllBytes(data), b.Take(100 * 1024).ToArray())
+                Assert.True(b.Skip(100 * 1024).All(Function(x) x = &HFF))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CreateBufferSizesTheEmmcAreas()
         Sta(Sub()
                 Dim frm = Host("OpenFile")
