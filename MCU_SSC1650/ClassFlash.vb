@@ -2084,10 +2084,10 @@ Extra:
         Dim iniStr() As String = {"UsbConnect", "PGMADR", "EUIC", "ECNT", "PVER"}
 
         '烧录次数总计，不随设置文件的参数改变
-        If Md = 0 Then
-            ' ECNT only advances when Md is 0 at this point. ReportError and the aborting branches
-            ' of isCancel zero Md, and Md also starts at 0 when MdNc holds the socket bit. The
-            ' counter is kept whatever EUI mode the setting file selects.
+        If Md <> 0 Then
+            ' ECNT advances when the socket is still in Md, after a run without failure.
+            ' ReportError and the aborting branches of isCancel zero Md. The counter is kept
+            ' whatever EUI mode the setting file selects.
             mEUIECNT += 1
             WriteINI(Sn, iniStr(3), mEUIECNT.ToString, IniFile)
         End If

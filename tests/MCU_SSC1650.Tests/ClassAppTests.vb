@@ -75,7 +75,10 @@ Public Class ClassAppTests
     Public Sub ProgramThenVerifyAndReadGiveTheBufferBack()
         Dim app = NewApp()
         Run(app, "EraseFlash")
+        Dim eui As String = gcBasePath & "\INI\MCU_SSC1650_EUI64.ini"
+        IO.File.WriteAllText(eui, "[Programmer01]" & vbCrLf & "EUIC=563412" & vbCrLf & "ECNT=5" & vbCrLf)
         Assert.True(Passed(Run(app, "ProgramFlash")))
+        Assert.Equal("6", UP2013Module.ModuleCommon.GetINI("Programmer01", "ECNT", "", eui))
         Assert.True(Passed(Run(app, "VerifyFlash")))
         IO.File.WriteAllBytes(mBuffer, New Byte(&H10800 - 1) {})
         Assert.True(Passed(Run(app, "ReadFlash")))
