@@ -167,16 +167,23 @@ Partial Public Class FormSetting
     Private Sub ComboBoxBootSize_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxBootSize.TextChanged
         If mBusy = True Then Exit Sub
         ' The text is multiplied by 1024 and divided by 131072, which counts it in units of 128.
-        ' For example, "4096" gives 32. The result must fit a byte, so values above 32767 make
-        ' CByte throw, as does text that CInt cannot convert.
-        dgvExtcsd(2, 60).Value = Hex00(CByte(CInt(ComboBoxBootSize.Text) * 1024 \ 131072))
+        ' For example, "4096" gives 32. Text that is empty, not a number or above 32767 leaves
+        ' the row as it was.
+        Try
+            dgvExtcsd(2, 60).Value = Hex00(CByte(CInt(ComboBoxBootSize.Text) * 1024 \ 131072))
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub ComboBoxRPMBSize_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxRPMBSize.SelectedIndexChanged
     End Sub
     Private Sub ComboBoxRPMBSize_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxRPMBSize.TextChanged
+        If mBusy = True Then Exit Sub
         ' Same conversion as the boot size, written to row 23 instead of row 60.
-        dgvExtcsd(2, 23).Value = Hex00(CByte(CInt(ComboBoxRPMBSize.Text) * 1024 \ 131072))
+        Try
+            dgvExtcsd(2, 23).Value = Hex00(CByte(CInt(ComboBoxRPMBSize.Text) * 1024 \ 131072))
+        Catch ex As Exception
+        End Try
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -330,7 +337,7 @@ Partial Public Class FormSetting
                 ids.Add("48424738")
                 ids.Add("48434738")
                 ids.Add("48594E49")
-            Case "13", "FE"
+            Case "13"
                 ids.Add("526576")
             Case "FE"           'Foresee 4分片
                 ids.Add("4D4D4330")

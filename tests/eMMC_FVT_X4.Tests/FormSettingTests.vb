@@ -118,6 +118,29 @@ Public Class FormSettingTests
     End Sub
 
     <Fact>
+    Public Sub ClearedSizeBoxesCanBeRetypedAndMakerFeListsItsDeviceIds()
+        Sta(Sub()
+                Dim frm = Dialog(NewApp())
+                Dim err As Exception = Nothing
+                Dim ids As New List(Of Object)
+                ShowAndDo(frm, Sub()
+                                   Try
+                                       frm.ComboBoxBootSize.Text = ""
+                                       frm.ComboBoxRPMBSize.Text = ""
+                                       frm.ComboBoxBootSize.Text = "512"
+                                   Catch ex As Exception
+                                       err = ex
+                                   End Try
+                                   frm.ComboBoxIdManuNand.SelectedItem = "FE"
+                                   ids.AddRange(frm.ComboBoxIdDevNand.Items.Cast(Of Object))
+                                   frm.ButtonCancel.PerformClick()
+                               End Sub)
+                Assert.Null(err)
+                Assert.Contains("50315858", ids)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DefaultSavesTheDefaultsAndCancelSavesNothing()
         Sta(Sub()
                 Dim app = NewApp()
