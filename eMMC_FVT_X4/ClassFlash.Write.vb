@@ -638,13 +638,14 @@ L_EndOfBifProgImage:
         Dim blockAddr As Integer
 
         For ptr = addrStart To addrEnd Step blockSize
+            ' This converts the byte address to a block index. For example, ptr 0x60000 with
+            ' blockSize 0x20000 gives 3. It uses the full block size, before the last chunk is
+            ' shortened.
+            blockAddr = ptr \ blockSize
+
             If ptr + blockSize > addrEnd Then
                 blockSize = addrEnd - ptr + 1
             End If
-
-            ' This converts the byte address to a block index. For example, ptr 0x60000 with
-            ' blockSize 0x20000 gives 3.
-            blockAddr = ptr \ blockSize
 
             Res = clsDll.eMmcWriteBlock(buf, blockAddr, 1, blockSize, pageSize, Md, Rmd)
 
@@ -684,14 +685,14 @@ L_EndOfBifProgImage:
         Dim Res As UP2013Module.ModuleDLL.gRes
 
         For ptr = addrStart To addrEnd Step blockSize
+            ' The buffer offset is converted to a block index the same way as the device address,
+            ' both with the full block size.
+            blockBuff = addrBuffer \ blockSize
+            blockAddr = ptr \ blockSize
 
             If ptr + blockSize > addrEnd Then
                 blockSize = addrEnd - ptr + 1
             End If
-
-            ' The buffer offset is converted to a block index the same way as the device address.
-            blockBuff = addrBuffer \ blockSize
-            blockAddr = ptr \ blockSize
 
             Res = clsDll.eMmcWriteBlock(fs, blockBuff, blockAddr, 1, blockSize, pageSize, Md, Rmd)
 
