@@ -123,6 +123,7 @@ Public Class FormSettingTests
                 Dim frm = Dialog(NewApp())
                 Dim err As Exception = Nothing
                 Dim ids As New List(Of Object)
+                Dim bootRow As Object = Nothing
                 ShowAndDo(frm, Sub()
                                    Try
                                        frm.ComboBoxBootSize.Text = ""
@@ -131,11 +132,13 @@ Public Class FormSettingTests
                                    Catch ex As Exception
                                        err = ex
                                    End Try
+                                   bootRow = frm.dgvExtcsd(2, 60).Value
                                    frm.ComboBoxIdManuNand.SelectedItem = "FE"
                                    ids.AddRange(frm.ComboBoxIdDevNand.Items.Cast(Of Object))
                                    frm.ButtonCancel.PerformClick()
                                End Sub)
                 Assert.Null(err)
+                Assert.Equal("04", bootRow)
                 Assert.Contains("50315858", ids)
             End Sub)
     End Sub
