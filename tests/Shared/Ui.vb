@@ -12,6 +12,7 @@ Public Module Ui
     Private ReadOnly mWork As New Concurrent.BlockingCollection(Of Action)
     Private mThread As Threading.Thread
     Private mDied As Exception
+    Private mUiError As Exception
 
     Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
 
@@ -34,6 +35,13 @@ Public Module Ui
                 mThread = New Threading.Thread(Sub()
                                                    Try
                                                        HoldDisplay()
+                                                       ' Without a handler Mono shows an exception dialog that nobody closes.
+                                                       AddHandler Application.ThreadException, Sub(sender, e)
+                                                                                                   mUiError = e.Exception
+                                                                                                   For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                                                                                       f.Close()
+                                                                                                   Next
+                                                                                               End Sub
                                                        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
                                                        For Each a As Action In mWork.GetConsumingEnumerable()
                                                            a()
@@ -50,17 +58,21 @@ Public Module Ui
         Dim err As Exception = Nothing
         Dim done As New Threading.ManualResetEvent(False)
         mWork.Add(Sub()
+                      mUiError = Nothing
                       Try
                           body()
                       Catch ex As Exception
                           err = ex
                       End Try
+                      If mUiError IsNot Nothing Then err = mUiError
                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                           f.Dispose()
                       Next
                       done.Set()
                   End Sub)
+        Dim hung As Date = Now.AddMinutes(5)
         While Not done.WaitOne(100)
+            If mDied Is Nothing AndAlso Now > hung Then mDied = New TimeoutException("still open: " & String.Join(" | ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & " " & Shown(f))))
             If mDied IsNot Nothing Then Throw New Exception("The UI thread died: " & mDied.ToString)
         End While
         If err IsNot Nothing Then Throw New Exception(err.ToString)
@@ -77,13 +89,18 @@ Public Module Ui
         Return True
     End Function
 
+    ''' <summary>What a window shows: its controls' texts and, for a message box, its message.</summary>
+    Private Function Shown(ByVal f As Form) As String
+        Return String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
+    End Function
+
     ''' <summary>Answers every message box that comes up with the button whose text is answer.</summary>
     Public Function AnswerBoxes(Optional ByVal answer As String = "OK") As Timer
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()
                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                                     If f.GetType().Name <> "MessageBoxForm" Then Continue For
-                                    Answered.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f))
+                                    Answered.Add(Shown(f))
                                     Dim b = f.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = answer)
                                     If b IsNot Nothing Then b.PerformClick() Else f.Close()
                                 Next
